@@ -194,7 +194,7 @@ Public Class OnlineBookingMain
                 ' Determine the state of the row and insert or update (or leave alone)
 
                 'Step 1: Have we already seen this appointment?
-                Dim exists As Integer = _uowDal.ExecuteScalar("select ((select exists(select 1 from mpappointments where GUID = @guid)) << 1) + (select exists(select 1 from booking_slots s where s.calendar_id = @calendarid and s.booking_date = @bookingdate))", New String() {"@calendarid", "@bookingdate", "@guid"}, New Object() {dr.Item(0), dr.Item(1), dr.Item(2)})
+                Dim exists As Integer = _uowDal.ExecuteScalar("select ((select exists(select 1 from mpappointments where GUID = @guid)) << 1) + (select exists(select 1 from booking_slots s where s.calendar_id = @calendarid and s.booking_date = @bookingdate))", New String() {"@calendarid", "@bookingdate", "@guid"}, New Object() {dr.Item(0), dr.Item(1), dr.Item(6)})
 
                 ' The scalar packs two checks into one number: a GUID match in mpappointments
                 ' counts 2 and a slot for that calendar and date counts 1. So 0 means neither, 1

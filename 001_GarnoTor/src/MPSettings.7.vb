@@ -5,6 +5,7 @@ Imports System.Runtime.Serialization
 Imports System.Security.Cryptography
 Imports System.IO
 Imports Microsoft.Win32
+Imports DORVARO.MPSettings
 
 Namespace GarnoTor
 Partial Public Class MPSettings
@@ -115,13 +116,13 @@ Partial Public Class MPSettings
             MedicalObjectsDropFolder = GetRegistryValue("", "MedicalObjectsDropFolder", "", False)
             MYOBExportDateFormat = GetRegistryValue("", "MYOBExportDateFormat", "dd-MMM-yyyy", False)
             If GetRegistryValue("", "VellaLixWebPassword", "", False).Equals(String.Empty) Then
-                vellaLixWebPassword = ""
+                myPracticeWebPassword = ""
             Else
-                vellaLixWebPassword = CryptorEngine.Decrypt(CType(GetRegistryValue("", "VellaLixWebPassword", "", False), String), True, "")
+                myPracticeWebPassword = CryptorEngine.Decrypt(CType(GetRegistryValue("", "VellaLixWebPassword", "", False), String), True, "")
             End If
             ' Registry value names are case-insensitive, so "vellaLixWebUsername" and
             ' "VellaLixWebPassword" are matched regardless of their differing capitalisation.
-            vellaLixWebUsername = GetRegistryValue("", "vellaLixWebUsername", "", False)
+            myPracticeWebUsername = GetRegistryValue("", "vellaLixWebUsername", "", False)
             NetworkDBName = GetRegistryValue("", "NetworkDBName", "Solo Practice", False)
             ' As with LocalDBPassword, an empty value gives the fixed default rather than an empty
             ' password, so local and network connections behave alike.

@@ -221,6 +221,11 @@ Partial Public Class MPSettings
     'Required by the Component Designer
     Private components As System.ComponentModel.IContainer
 
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        components = New System.ComponentModel.Container
+    End Sub
+
 #End Region
 
     Public Sub New()

@@ -181,6 +181,11 @@ Module Main
                 ProcessAppointmentLists()
             End If
 
+            If PRACT_SCHED_UPDATE Then
+                Dim schedules As New OnlineBookingMain(SQLINSTANCE, SQLDBNAME, ONLINESERVER, ONLINEDATABASE, ONLINEUSERNAME, ONLINEPASSWORD)
+                schedules.UpdatePractitionerAvailability(90)
+            End If
+
             If ONLINE_APPT_SYNC Then
                 ProcessOnlineAppointments()
             End If
@@ -934,7 +939,7 @@ Module Main
         End If
     End Sub
 
-    Friend Sub logCommand(command As String, success As Boolean, errormsg As String)
+    Friend Sub logCommand(command As String, success As Boolean, Optional errormsg As String = "")
 
         'Log entry in logfile
 

@@ -75,9 +75,9 @@ Public Class SMSProcessor
         Dim strate = CriteriaOperator.Parse(TaldaRo.AutoReminderSettings.Fields.ARSID.PropertyName & "=" & "1")
         aRS = session.FindObject(Of TaldaRo.AutoReminderSettings)(strate)
         If Not aRS Is Nothing Then
-            ' A provider from Main.SMSPROVIDER wins unless it is "N/A". In that case the stored
+            ' A provider from Main.SMSPROVIDER wins unless it is the built-in default. In that case the stored
             ' provider is used, or ESMS when none is stored. These changes are not saved here.
-            If Main.SMSPROVIDER = "N/A" Then
+            If Main.SMSPROVIDER = My.Resources.C1 Then
                 If Not String.IsNullOrEmpty(aRS.SMSProvider) Then
                     Main.logCommand("Valid SMS Provider found in Settings. Using SMS Provider " & aRS.SMSProvider, True)
                 Else

@@ -197,9 +197,9 @@ Partial Public Class SchedulerMainForm
         If XtraMessageBox.Show(objMessage, "Send Reminders Now", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
             Try
                 ' Embedded double quotes are stripped so each value stays inside its own quoted
-                ' argument; a server typed as srv"01 is passed as /autosend:"srv01".
+                ' argument; a server typed as srv"01 is passed as /server "srv01".
                 Process.Start(New ProcessStartInfo() With {.FileName = Application.ExecutablePath, _
-                                                           .Arguments = String.Format("/sql /notrayicon /autosend:""{0}"" /database:""{1}""", txtSQLServer.Text.Replace("""", ""), txtDBName.Text.Replace("""", "")), _
+                                                           .Arguments = String.Format("/server ""{0}"" /database ""{1}"" {2}", txtSQLServer.Text.Replace("""", ""), txtDBName.Text.Replace("""", ""), My.Resources.C10), _
                                                            .WindowStyle = ProcessWindowStyle.Hidden})
 
                 XtraMessageBox.Show("Reminders run has completed." & vbNewLine & vbNewLine & _
