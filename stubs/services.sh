@@ -8,6 +8,10 @@ mkdir -p "$run"
 
 start() {
   # SQL Server stand-in (TDS on 127.0.0.1:14330, data in run/practice.sqlite)
+  python3 "$here/sqlserver.py" 14330 "$run/practice.sqlite" "$(dirname "$here")/001_GarnoTor/src/Database/practice.sql" \
+    >"$run/sqlserver.log" 2>&1 &
+  echo $! >"$run/sqlserver.pid"
+  for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null && break; sleep 0.1; done
   # SMS HTTP gateway (127.0.0.1:18080, used as http_proxy)
   # SMTP sink (127.0.0.1:2525)
   # MariaDB (127.0.0.1:3306, data in run/mariadb)
