@@ -184,7 +184,7 @@ def to_kind(kind, v):
 
 def us_varchar(s, size=1):
     b = s.encode("utf-16-le")
-    return struct.pack("<B" if size == 1 else "<H", len(s)) + b
+    return struct.pack("<B" if size == 1 else "<H", len(b) // 2) + b
 
 
 def type_info(kind):
@@ -353,24 +353,34 @@ class Session(socketserver.BaseRequestHandler):
         try:
             while True:
                 ptype, status, data = self.read_message()
-                if status & 0x08 and self.db.in_transaction:  # reset of a pooled connection
-                    self.db.execute("ROLLBACK")
-                if ptype == 0x12:
-                    self.send(self.prelogin())
-                elif ptype == 0x10:
-                    self.send(self.login(data))
-                elif ptype == 0x01:
-                    r = Reader(data)
-                    r.take(r.u("I") - 4)
-                    self.send(self.run(r.data[r.pos:].decode("utf-16-le"), {}, False))
-                elif ptype == 0x03:
-                    self.send(self.rpc(data))
-                elif ptype == 0x0E:
-                    self.send(self.transaction(data))
-                elif ptype == 0x06:
-                    self.send(self.done(0x20, 0, 0))
+                try:
+                    reply = self.reply(ptype, status, data)
+                except (EOFError, ConnectionError):
+                    raise
+                except Exception as exc:
+                    reply = self.error(exc) + self.done(0x02, 0, 0)
+                if reply:
+                    self.send(reply)
         except (EOFError, ConnectionError):
             pass
+
+    def reply(self, ptype, status, data):
+        if status & 0x08 and self.db.in_transaction:  # reset of a pooled connection
+            self.db.execute("ROLLBACK")
+        if ptype == 0x12:
+            return self.prelogin()
+        if ptype == 0x10:
+            return self.login(data)
+        if ptype == 0x01:
+            r = Reader(data)
+            r.take(r.u("I") - 4)
+            return self.run(r.data[r.pos:].decode("utf-16-le"), {}, False)
+        if ptype == 0x03:
+            return self.rpc(data)
+        if ptype == 0x0E:
+            return self.transaction(data)
+        if ptype == 0x06:  # attention: the answer was already sent in full
+            return self.done(0x20, 0, 0)
 
     def prelogin(self):
         opts = [(0, bytes([14, 0, 0x0C, 0x40, 0, 0])), (1, b"\x02"), (2, b"\x00"), (3, b"\0\0\0\0"), (4, b"\x00")]
@@ -413,10 +423,10 @@ class Session(socketserver.BaseRequestHandler):
         # Runs each statement of the batch; returns the tokens of their results.
         out, token = [], 0xFF if in_proc else 0xFD
         for stmt in split_statements(batch):
-            sql = translate(stmt)
-            if not sql.strip():
-                continue
             try:
+                sql = translate(stmt)
+                if not sql.strip():
+                    continue
                 cur = self.db.execute(sql, params)
                 if cur.description:
                     rows = cur.fetchall()
@@ -425,7 +435,7 @@ class Session(socketserver.BaseRequestHandler):
                     out.append(self.done(0x10, 0xC3, max(cur.rowcount, 0), token))
                 else:
                     out.append(self.done(0, 0, 0, token))
-            except (sqlite3.Error, ValueError, OverflowError) as exc:
+            except Exception as exc:
                 out.append(self.error(exc) + self.done(0x02, 0, 0, token))
                 break
         if not out:
@@ -469,7 +479,7 @@ class Session(socketserver.BaseRequestHandler):
             r.take(1)
             values.append((name, r.param_value()))
         if proc not in (10, "sp_executesql"):
-            return self.error("procedure not supported: %s" % proc) + self.done(0x02, 0, 0)
+            raise ValueError("procedure not supported: %s" % proc)
         params = {name[1:].lower(): sql_value(v) for name, v in values[2:]}
         return self.run(values[0][1], params, True)
 
@@ -477,12 +487,6 @@ class Session(socketserver.BaseRequestHandler):
         r = Reader(data)
         r.take(r.u("I") - 4)
         request = r.u("H")
-        try:
-            return self.transaction_request(request)
-        except sqlite3.Error as exc:
-            return self.error(exc) + self.done(0x02, 0, 0)
-
-    def transaction_request(self, request):
         if request == 5:
             self.db.execute("BEGIN IMMEDIATE")
             self.txn += 1
@@ -492,7 +496,7 @@ class Session(socketserver.BaseRequestHandler):
                 self.db.execute("COMMIT" if request == 7 else "ROLLBACK")
             env = self.envchange(9 if request == 7 else 10, b"\x00", b"\x08" + struct.pack("<Q", self.txn))
         else:
-            return self.error("transaction request not supported: %d" % request) + self.done(0x02, 0, 0)
+            raise ValueError("transaction request not supported: %d" % request)
         return env + self.done(0, 0, 0)
 
 
