@@ -1,9 +1,11 @@
 #!/usr/bin/env bash
-# Builds everything and runs all the tests under Mono.
+# Builds everything, starts the stand-ins (stubs/services.sh) and runs all the tests under Mono.
 set -euo pipefail
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
+export MONO_IOMAP=all http_proxy=http://127.0.0.1:18080
 dotnet build tests/Tests.vbproj -nologo -v q -clp:ErrorsOnly
+bash stubs/services.sh start
+trap 'bash stubs/services.sh stop' EXIT
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 set +e
 mono "$runner" tests/bin/Debug/net48/Tests.dll -noshadow -xml run-tests.xml
