@@ -12,16 +12,38 @@ start() {
     >"$run/sqlserver.log" 2>&1 &
   echo $! >"$run/sqlserver.pid"
   for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null && break; sleep 0.1; done
-  # SMS HTTP gateway (127.0.0.1:18080, used as http_proxy)
-  # SMTP sink (127.0.0.1:2525)
-  # MariaDB (127.0.0.1:3306, data in run/mariadb)
+  # SMS HTTP gateway (127.0.0.1:18080, used as http_proxy; data in run/sms)
+  python3 "$here/gateway.py" 18080 "$run/sms" >"$run/gateway.log" 2>&1 </dev/null &
+  echo $! >"$run/gateway.pid"
+  # SMTP sink (127.0.0.1:2525; messages in run/mail)
+  python3 "$here/smtpsink.py" 2525 "$run/mail" >"$run/smtpsink.log" 2>&1 </dev/null &
+  echo $! >"$run/smtpsink.pid"
+  for p in 18080 2525; do
+    for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/$p) 2>/dev/null && break; sleep 0.1; done
+  done
+  # MariaDB (127.0.0.1:3306, data in run/mariadb), with the online-booking database and user that
+  # My.Settings names by default (OnlineBookingDatabase, OnlineBookingUsername, OnlineBookingPassword)
+  [ -d "$run/mariadb/mysql" ] || mariadb-install-db --no-defaults --user=root --datadir="$run/mariadb" \
+    --skip-test-db >"$run/mariadb.log" 2>&1
+  mariadbd --no-defaults --user=root --datadir="$run/mariadb" --bind-address=127.0.0.1 --port=3306 \
+    --skip-name-resolve --socket="$run/mariadb.sock" --pid-file="$run/mariadb.pid" >>"$run/mariadb.log" 2>&1 &
+  echo $! >"$run/mariadb.pid"
+  local sql=(mariadb --no-defaults -S "$run/mariadb.sock" -u root)
+  for _ in $(seq 100); do "${sql[@]}" -e '' 2>/dev/null && break; sleep 0.2; done
+  if ! "${sql[@]}" -e 'use onlinebooking' 2>/dev/null; then
+    "${sql[@]}" -e "create database onlinebooking; create user if not exists onlinebooking@'%' identified by 'onlinebooking';
+      grant all on onlinebooking.* to onlinebooking@'%'"
+    "${sql[@]}" onlinebooking <"$(dirname "$here")/001_GarnoTor/src/Database/onlinebooking.sql"
+  fi
   :
 }
 
 stop() {
   for f in "$run"/*.pid; do
     [ -e "$f" ] || continue
-    kill "$(cat "$f")" 2>/dev/null || true
+    p=$(cat "$f" 2>/dev/null) || continue
+    kill "$p" 2>/dev/null || true
+    while s=$(ps -o stat= -p "$p") && [ "${s#Z}" = "$s" ]; do sleep 0.1; done
     rm -f "$f"
   done
 }
