@@ -57,7 +57,7 @@ Namespace Microsoft.Win32.TaskScheduler
 
         Public ReadOnly Property Tasks As List(Of Task)
             Get
-                Return Directory.GetFiles(_dir, "*.xml").OrderBy(Function(f) f).Select(Function(f) New Task(Me, IO.Path.GetFileNameWithoutExtension(f), TaskDefinition.Load(XElement.Load(f)))).ToList()
+                Return Directory.GetFiles(_dir, "*.xml").OrderBy(Function(f) f).Select(Function(f) New Task(IO.Path.GetFileNameWithoutExtension(f), TaskDefinition.Load(XElement.Load(f)))).ToList()
             End Get
         End Property
 
@@ -71,7 +71,7 @@ Namespace Microsoft.Win32.TaskScheduler
         ''' <summary>Creates the task, or replaces the one of that name.</summary>
         Public Function RegisterTaskDefinition(taskPath As String, definition As TaskDefinition) As Task
             definition.ToXml().Save(FileOf(taskPath))
-            Return New Task(Me, taskPath, definition)
+            Return New Task(taskPath, definition)
         End Function
 
         Public Sub DeleteTask(taskName As String, Optional exceptionOnNotExists As Boolean = True)
@@ -103,13 +103,11 @@ Namespace Microsoft.Win32.TaskScheduler
     End Class
 
     Public Class Task
-        Friend Sub New(folder As TaskFolder, taskName As String, def As TaskDefinition)
-            Me.Folder = folder
+        Friend Sub New(taskName As String, def As TaskDefinition)
             Name = taskName
             Definition = def
         End Sub
 
-        Public ReadOnly Property Folder As TaskFolder
         Public ReadOnly Property Name As String
         Public ReadOnly Property Definition As TaskDefinition
 
