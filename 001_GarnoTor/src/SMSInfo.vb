@@ -40,8 +40,8 @@ Public Class SMSInfoSMSGlobal
             If responseFromServer.Contains("OK:") Then
 
 
-                Dim index As Integer = responseFromServer.IndexOf(" ") + 1
-                Dim ind As Integer = responseFromServer.IndexOf(" ") + 2
+                Dim ind As Integer = responseFromServer.IndexOf("ID: ") + 5
+                Dim index As Integer = responseFromServer.IndexOf(" ", ind) + 1
 
                 responseFromServer = Mid(responseFromServer, ind, (index - ind))
 

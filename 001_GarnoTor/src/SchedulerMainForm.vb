@@ -105,21 +105,21 @@ Partial Public Class SchedulerMainForm
     ''' folders hold a task with the same name, the one visited last sets the controls.
     ''' </summary>
     Private Sub ActOnTask(t As Task)
-        If t.Name = "Scheduler SMS Autoreminders" Then
+        If t.Name = "myPractice Schedule 1" Then
             ' This shows when the task will run next, not a stored schedule time.
             sch1Time.EditValue = t.NextRunTime
             chkSch1Enabled.Checked = t.Enabled
         End If
-        If t.Name = "Scheduler SMS Autoreminders 2" Then
+        If t.Name = "myPractice Schedule 2" Then
             sch2Time.EditValue = t.NextRunTime
             chkSch2Enabled.Checked = t.Enabled
         End If
-        If t.Name = "MyPractice Scheduler Sending TOD Lists" Then
+        If t.Name = "myPractice Send Task Lists" Then
             schTaskLists.EditValue = t.NextRunTime
             chkSendTasksList.Checked = t.Enabled
         End If
 
-        If t.Name = "Scheduler SMS Reply Receipt" Then
+        If t.Name = "myPractice Check SMS Replies" Then
             ' This task has no time field on the form, so only its enabled state is read.
             chkSMSRepliesEnabled.Checked = t.Enabled
         End If
