@@ -400,7 +400,7 @@ Public Class SMSProcessor
             .Sendername = aRS.PracticeName
             ' MessageBody above holds the raw template. The transformed text is passed to
             ' SendEmail explicitly.
-            Message = MessageTransformer.ProcessReminderMessage(Message, ReminderToSend)
+            Message = MessageTransformer.ProcessReminderMessage(Message, ReminderToSend, aRS.UserName)
             Dim emails As New List(Of String)
             emails.Add(email)
             Try

@@ -30,14 +30,14 @@ Public Class uSMS
 
         ' Non-empty global settings override the reminder settings, and the provider falls back to
         ' SMSGLOBAL when neither names one.
-        If SMSPROVIDER = "" Then
+        If Main.SMSPROVIDER = "" Then
             If String.IsNullOrEmpty(_SMSHelper.SMSProvider) Then
                 _SMSProvider = "SMSGLOBAL"
             Else
                 _SMSProvider = _SMSHelper.SMSProvider
             End If
         Else
-            _SMSProvider = SMSPROVIDER
+            _SMSProvider = Main.SMSPROVIDER
         End If
         If SMSUSERNAME = "" Then
             Username = _SMSHelper.AutoReminderSMSAccount
