@@ -43,7 +43,7 @@ stop() {
     [ -e "$f" ] || continue
     p=$(cat "$f" 2>/dev/null) || continue
     kill "$p" 2>/dev/null || true
-    while s=$(ps -o stat= -p "$p") && [ "${s#Z}" = "$s" ]; do sleep 0.1; done
+    for _ in $(seq 300); do s=$(ps -o stat= -p "$p") && [ "${s#Z}" = "$s" ] || break; sleep 0.1; done
     rm -f "$f"
   done
 }

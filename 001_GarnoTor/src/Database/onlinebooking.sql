@@ -25,7 +25,8 @@ CREATE TABLE ts_booking_dates (
   UNIQUE KEY calendar_id (calendar_id, `date`)
 );
 
--- MPGUID: the practice appointment booked for this online booking. Cancelled: set by the booking site.
+-- MPGUID: the practice appointment booked for this online booking (CHAR(36): read as a Guid).
+-- Cancelled: set by the booking site.
 CREATE TABLE ts_booking_bookings (
   id INT UNSIGNED NOT NULL PRIMARY KEY,
   calendar_id INT UNSIGNED NOT NULL,
@@ -52,7 +53,7 @@ CREATE TABLE ts_booking_bookings (
   booking_status VARCHAR(100) NULL,
   payment_method VARCHAR(100) NULL,
   payment_option VARCHAR(100) NULL,
-  MPGUID VARCHAR(100) NULL,
+  MPGUID CHAR(36) NULL,
   Cancelled TINYINT NOT NULL DEFAULT 0,
   KEY calendar_id (calendar_id)
 );
