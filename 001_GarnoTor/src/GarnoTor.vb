@@ -154,7 +154,7 @@ Public Class OnlineBookingMain
                     .PractitionerID = r.Values(1)
                     Dim customerDescription As String = r.Values(3).ToString + ", " + r.Values(4).ToString + ", " + r.Values(5).ToString
                     ' The extra detail in column 6 is appended only when it is not null.
-                    If IsDBNull(r.Values(6)) Then
+                    If IsNothing(r.Values(6)) Then
                         .DescriptionString = customerDescription
                     Else
                         .DescriptionString = customerDescription + ", " + r.Values(6).ToString
@@ -177,7 +177,7 @@ Public Class OnlineBookingMain
                     .LocationID = 1
                     .PractitionerID = r.Values(1)
                     Dim customerDescription As String = r.Values(3).ToString + ", " + r.Values(4).ToString + ", " + r.Values(5).ToString
-                    If IsDBNull(r.Values(6)) Then
+                    If IsNothing(r.Values(6)) Then
                         .DescriptionString = customerDescription
                     Else
                         .DescriptionString = customerDescription + ", " + r.Values(6).ToString
