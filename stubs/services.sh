@@ -6,23 +6,24 @@ here=$(cd "$(dirname "$0")" && pwd)
 run="$(dirname "$here")/run"
 mkdir -p "$run"
 
+up() { (exec 3<>/dev/tcp/127.0.0.1/"$1") 2>/dev/null; }
+wait_up() { for _ in $(seq 100); do up "$1" && return; sleep 0.1; done; }
+
+# A service whose port already answers is left as it is.
 start() {
   # SQL Server stand-in (TDS on 127.0.0.1:14330, data in run/practice.sqlite)
-  python3 "$here/sqlserver.py" 14330 "$run/practice.sqlite" "$(dirname "$here")/001_GarnoTor/src/Database/practice.sql" \
-    >"$run/sqlserver.log" 2>&1 &
-  echo $! >"$run/sqlserver.pid"
-  for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null && break; sleep 0.1; done
+  up 14330 || { python3 "$here/sqlserver.py" 14330 "$run/practice.sqlite" \
+    "$(dirname "$here")/001_GarnoTor/src/Database/practice.sql" >"$run/sqlserver.log" 2>&1 </dev/null &
+    echo $! >"$run/sqlserver.pid"; wait_up 14330; }
   # SMS HTTP gateway (127.0.0.1:18080, used as http_proxy; data in run/sms)
-  python3 "$here/gateway.py" 18080 "$run/sms" >"$run/gateway.log" 2>&1 </dev/null &
-  echo $! >"$run/gateway.pid"
+  up 18080 || { python3 "$here/gateway.py" 18080 "$run/sms" >"$run/gateway.log" 2>&1 </dev/null &
+    echo $! >"$run/gateway.pid"; wait_up 18080; }
   # SMTP sink (127.0.0.1:2525; messages in run/mail)
-  python3 "$here/smtpsink.py" 2525 "$run/mail" >"$run/smtpsink.log" 2>&1 </dev/null &
-  echo $! >"$run/smtpsink.pid"
-  for p in 18080 2525; do
-    for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/$p) 2>/dev/null && break; sleep 0.1; done
-  done
+  up 2525 || { python3 "$here/smtpsink.py" 2525 "$run/mail" >"$run/smtpsink.log" 2>&1 </dev/null &
+    echo $! >"$run/smtpsink.pid"; wait_up 2525; }
   # MariaDB (127.0.0.1:3306, data in run/mariadb), with the online-booking database and user that
   # My.Settings names by default (OnlineBookingDatabase, OnlineBookingUsername, OnlineBookingPassword)
+  up 3306 && return
   [ -d "$run/mariadb/mysql" ] || mariadb-install-db --no-defaults --user=root --datadir="$run/mariadb" \
     --skip-test-db >"$run/mariadb.log" 2>&1
   mariadbd --no-defaults --user=root --datadir="$run/mariadb" --bind-address=127.0.0.1 --port=3306 \
@@ -35,7 +36,6 @@ start() {
       grant all on onlinebooking.* to onlinebooking@'%'"
     "${sql[@]}" onlinebooking <"$(dirname "$here")/001_GarnoTor/src/Database/onlinebooking.sql"
   fi
-  :
 }
 
 stop() {
