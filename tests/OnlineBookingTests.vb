@@ -84,11 +84,16 @@ Public Class OnlineBookingTests
         RunJob("/UpdatePractitionersSchedule")
 
         Assert.Equal({"9201|Online Practitioner 9201"}, Texts("SELECT CONCAT_WS('|', user_id, calendar_title) FROM calendars WHERE id = @p0", S))
-        Dim days = Texts("SELECT CONCAT_WS('|', date1, slot_length, start_time, end_time, lunch_break_start, lunch_break_end, is_dayoff) FROM dates WHERE calendar_id = @p0 ORDER BY date1", S)
+        Const daysQuery = "SELECT CONCAT_WS('|', date1, slot_length, start_time, end_time, lunch_break_start, lunch_break_end, is_dayoff) FROM dates WHERE calendar_id = @p0 ORDER BY date1"
+        Dim days = Texts(daysQuery, S)
         Assert.Equal(Enumerable.Range(0, 91).Select(Function(d) Format(T.AddDays(d), "yyyy-MM-dd")), days.Select(Function(r) r.Substring(0, 10)))
         Assert.Equal("30|09:00|17:00|12:00|13:00|False", days(1).Substring(11))
         Assert.Equal("30|08:00|11:00|||False", days(2).Substring(11))
         Assert.All(days.Where(Function(r, d) d <> 1 AndAlso d <> 2), Sub(r) Assert.Equal("0|||||1", r.Substring(11)))
+
+        ' A second run updates the days it wrote instead of adding them again.
+        RunJob("/UpdatePractitionersSchedule")
+        Assert.Equal(days, Texts(daysQuery, S))
     End Sub
 
     <Fact>
@@ -97,6 +102,8 @@ Public Class OnlineBookingTests
         Available(uow, Y, 90, "09:00", "12:00")
         Dim kept As New Appointments(uow) With {.AppointmentGUID = Guid.NewGuid, .PractitionerID = Y, .LabelID = Y, .StatusID = 1, .ClientGUID = Guid.NewGuid,
             .AppointmentStartTime = At(1, "10:00"), .AppointmentEndTime = At(1, "10:30"), .AppointmentCancelled = False}
+        Dim later As New Appointments(uow) With {.AppointmentGUID = Guid.NewGuid, .PractitionerID = Y, .LabelID = Y, .StatusID = 1, .ClientGUID = Guid.NewGuid,
+            .AppointmentStartTime = At(1, "11:00"), .AppointmentEndTime = At(1, "11:30"), .AppointmentCancelled = False}
         Dim cancelled As New Appointments(uow) With {.AppointmentGUID = Guid.NewGuid, .PractitionerID = Y, .LabelID = Y, .StatusID = 1, .ClientGUID = Guid.NewGuid,
             .AppointmentStartTime = At(2, "11:00"), .AppointmentEndTime = At(2, "11:30"), .AppointmentCancelled = True}
         uow.CommitChanges()
@@ -116,8 +123,9 @@ Public Class OnlineBookingTests
         Assert.Equal({"Ann Lee, ann@example.com, 0400", "Bo Chen, bo@example.com, 0411, Back pain"}, booked.Select(Function(a) a.AppointmentNotes))
         Assert.Equal({At(90, "09:30"), At(90, "10:00")}, booked.Select(Function(a) a.AppointmentStartTime))
         Dim copies = "SELECT CONCAT_WS('|', b.customer_name, b.booking_status, s.booking_date, s.start_time, s.end_time, s.start_ts, m.GUID) FROM booking_slots s " &
-            "JOIN ts_booking_bookings b ON b.id = s.booking_id JOIN mpappointments m ON m.booking_id = s.id WHERE s.calendar_id = @p0 ORDER BY s.booking_date"
+            "JOIN ts_booking_bookings b ON b.id = s.booking_id JOIN mpappointments m ON m.booking_id = s.id WHERE s.calendar_id = @p0 ORDER BY s.booking_date, s.start_time"
         Assert.Equal({String.Join("|", "MP Booking Supplies", "approved", Format(T.AddDays(1), "yyyy-MM-dd"), "10:00:00", "10:30:00", New DateTimeOffset(At(1, "10:00")).ToUnixTimeSeconds(), kept.AppointmentGUID),
+                      String.Join("|", "MP Booking Supplies", "approved", Format(T.AddDays(1), "yyyy-MM-dd"), "11:00:00", "11:30:00", New DateTimeOffset(At(1, "11:00")).ToUnixTimeSeconds(), later.AppointmentGUID),
                       String.Join("|", "MP Booking Supplies", "deleted", Format(T.AddDays(2), "yyyy-MM-dd"), "11:00:00", "11:30:00", New DateTimeOffset(At(2, "11:00")).ToUnixTimeSeconds(), cancelled.AppointmentGUID)},
                      Texts(copies, Y))
 
@@ -128,7 +136,7 @@ Public Class OnlineBookingTests
         practice = New UnitOfWork(XpoDefault.DataLayer)
         Assert.Equal({1, 7}, booked.Select(Function(a) practice.GetObjectByKey(Of Appointments)(a.AppointmentGUID).StatusID))
         Assert.Equal(guids, Texts("SELECT MPGUID FROM xx WHERE id IN (701, 702) ORDER BY id"))
-        Assert.Equal({"4|4|2"}, Texts("SELECT CONCAT_WS('|', (SELECT COUNT(*) FROM ts_booking_bookings), (SELECT COUNT(*) FROM ts_booking_bookings_slots), (SELECT COUNT(*) FROM mpappointments))"))
+        Assert.Equal({"5|5|3"}, Texts("SELECT CONCAT_WS('|', (SELECT COUNT(*) FROM ts_booking_bookings), (SELECT COUNT(*) FROM ts_booking_bookings_slots), (SELECT COUNT(*) FROM mpappointments))"))
     End Sub
 
 End Class

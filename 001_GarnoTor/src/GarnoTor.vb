@@ -60,7 +60,8 @@ Public Class OnlineBookingMain
                 ' Each row gets its own unit of work and commit, so a failure on one row leaves
                 ' the earlier rows saved.
                 Dim uow As New DevExpress.Xpo.UnitOfWork(_mysqlDAL)
-                Dim cn As New timeslots.dates(uow)
+                Dim cn As timeslots.dates = uow.FindObject(Of timeslots.dates)(DevExpress.Data.Filtering.CriteriaOperator.Parse("calendar_id = ? And date1 = ?", dr.Item("PractitionerID"), dr.Item("AppointmentDate")))
+                If IsNothing(cn) Then cn = New timeslots.dates(uow)
                 cn.calendar_id = dr.Item("PractitionerID")
                 cn.date1 = dr.Item("AppointmentDate")
                 cn.slot_length = dr.Item("SlotLength")
@@ -197,11 +198,11 @@ Public Class OnlineBookingMain
                 Dim exists As Integer = _uowDal.ExecuteScalar("select ((select exists(select 1 from mpappointments where GUID = @guid)) << 1) + (select exists(select 1 from booking_slots s where s.calendar_id = @calendarid and s.booking_date = @bookingdate))", New String() {"@calendarid", "@bookingdate", "@guid"}, New Object() {dr.Item(0), dr.Item(1), dr.Item(6)})
 
                 ' The scalar packs two checks into one number: a GUID match in mpappointments
-                ' counts 2 and a slot for that calendar and date counts 1. So 0 means neither, 1
-                ' slot only, 2 GUID only and 3 both. Values 2 and 3 match no case, so the row is
-                ' left alone.
+                ' counts 2 and a slot for that calendar and date counts 1. So 0 and 1 mean the
+                ' appointment is new, 2 that it has moved off its slot's date, and 3 that it is
+                ' in place, so the row is left alone.
                 Select Case exists
-                    Case 0
+                    Case 0, 1
                         'NEW Appointment.
 
                         'Add the information so that the online booking is blocked out
@@ -242,7 +243,7 @@ Public Class OnlineBookingMain
                         mpappt.AppointmentGUID = dr.Item(6)
                         uow.CommitChanges()
 
-                    Case 1
+                    Case 2
 
                         Dim uow As New DevExpress.Xpo.UnitOfWork(_mysqlDAL)
 
