@@ -56,17 +56,12 @@ Public Class OnlineBookingTests
         Return T.AddDays(d).Add(TimeSpan.Parse(time))
     End Function
 
-    ''' <summary>Runs the program as its scheduled task does: App.exe under Mono with the job's switch.</summary>
+    ''' <summary>Runs the program as its scheduled task does: App.exe with the job's switch.</summary>
     Private Shared Sub RunJob(switch As String)
         Dim settings = Global.My.MySettings.Default
-        Dim args = {IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "App.exe"), switch, "/Server", settings.myPracticeServer, "/Database", settings.myPracticeDBName,
+        RunProgram(switch, "/Server", settings.myPracticeServer, "/Database", settings.myPracticeDBName,
             "/OnlineServer", settings.OnlineBookingServer, "/OnlineDatabase", settings.OnlineBookingDatabase,
-            "/OnlineUsername", settings.OnlineBookingUsername, "/OnlinePassword", settings.OnlineBookingPassword}
-        Using p = Process.Start(New ProcessStartInfo("mono", String.Join(" ", args.Select(Function(a) """" & a & """"))) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
-            Dim output = p.StandardOutput.ReadToEnd() & p.StandardError.ReadToEnd()
-            p.WaitForExit()
-            Assert.True(p.ExitCode = 0, output)
-        End Using
+            "/OnlineUsername", settings.OnlineBookingUsername, "/OnlinePassword", settings.OnlineBookingPassword)
     End Sub
 
     ''' <summary>The first column of each row of a query on the online database.</summary>
