@@ -8,7 +8,9 @@ bash stubs/services.sh start
 trap 'bash stubs/services.sh stop' EXIT
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 set +e
-mono "$runner" tests/bin/Debug/net48/Tests.dll -noshadow -xml run-tests.xml
+# The settings window's tests need a display: a virtual one when there is none.
+x=(); [ -n "${DISPLAY:-}" ] || x=(xvfb-run -a -s "-screen 0 1280x1024x24")
+"${x[@]}" mono "$runner" tests/bin/Debug/net48/Tests.dll -noshadow -xml run-tests.xml
 rc=$?
 set -e
 python3 - <<'PY'
