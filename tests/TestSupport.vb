@@ -6,11 +6,12 @@ Imports DevExpress.Xpo
 ''' </summary>
 Module TestSupport
 
-    ''' <summary>A unit of work on the practice database, through the data layer Main sets up.</summary>
+    ''' <summary>
+    ''' A unit of work on the practice database, after the program's own start in batch mode with no
+    ''' job (log file, country code option, data layer), in this process.
+    ''' </summary>
     Function Practice() As UnitOfWork
-        GarnoTor.Main.SQLINSTANCE = Global.My.MySettings.Default.myPracticeServer
-        GarnoTor.Main.SQLDBNAME = Global.My.MySettings.Default.myPracticeDBName
-        Assert.Equal(0, GarnoTor.Main.SetXPODefaults())
+        GarnoTor.Main.main({"/server", Global.My.MySettings.Default.myPracticeServer, "/database", Global.My.MySettings.Default.myPracticeDBName})
         Return New UnitOfWork(XpoDefault.DataLayer)
     End Function
 
