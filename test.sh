@@ -12,6 +12,11 @@ set +e
 x=(); [ -n "${DISPLAY:-}" ] || x=(xvfb-run -a -s "-screen 0 1280x1024x24")
 "${x[@]}" mono "$runner" tests/bin/Debug/net48/Tests.dll -noshadow -xml run-tests.xml
 rc=$?
+# The README's example of the library, built and run once against the practice database the tests made.
+ex=run/example; mkdir -p "$ex"
+sed -n '/^```vb$/,/^```$/p' README.md | sed '1d;$d' >"$ex/Example.vb"
+echo '<Project Sdk="Microsoft.NET.Sdk"><PropertyGroup><OutputType>Exe</OutputType></PropertyGroup><ItemGroup><ProjectReference Include="../../002_DORVARO/src/DORVARO.vbproj" /></ItemGroup></Project>' >"$ex/Example.vbproj"
+{ dotnet build "$ex/Example.vbproj" -nologo -v q -clp:ErrorsOnly -o "$ex/bin" && mono "$ex/bin/Example.exe"; } || rc=1
 set -e
 python3 - <<'PY'
 import xml.etree.ElementTree as ET
