@@ -113,4 +113,33 @@ Public Class ReminderTests
         Assert.Contains(New XPCollection(Of AutoReminderNotificationHistory)(uow), Function(n) n.SentTo = "notify@practice.example" AndAlso n.SendDateTime > Now.AddMinutes(-2) AndAlso n.NotificationDetail.Contains("Sam Test"))
     End Sub
 
+    <Fact>
+    Public Sub TestRunSendsOnlyTheNoticeToTheTestAddressAndOnlyLogsTheUpdate()
+        Dim log As String = Nothing
+        Dim out = Sent(log, "C10", "C7", "2", "C6", "C4", "test@practice.example", "C5", "0400999888")
+
+        Dim notice = Assert.Single(out)
+        Assert.StartsWith("X-Envelope-From: reminders@practice.example" & vbCrLf & "X-Envelope-To: test@practice.example" & vbCrLf, notice)
+        Assert.Contains("<td>0400999888</td><td>True</td><td>SMS</td><td>Sam Test</td>", notice)
+        Assert.Contains("<td>test@practice.example</td><td>True</td><td>SMS</td><td>Mia Test</td>", notice)
+        Assert.Contains("TRUE" & sms.AppointmentGUID.ToString & "C40UPDATED", log)
+        Assert.Equal("False|False", Marks(sms))
+        Assert.Equal("False|False", Marks(mail))
+        ' The e-mail history row is written in a test run too, with the test address; the SMS one is not.
+        Dim history = New XPCollection(Of AutoReminderHistory)(Practice(), CriteriaOperator.Parse("ClientGUID = ? Or ClientGUID = ?", SmsClient, MailClient))
+        Assert.Equal({"Emailtest@practice.example"}, history.Select(Function(h) h.NotificationType & h.SentTo))
+    End Sub
+
+    <Fact>
+    Public Sub WithoutSmsCreditNothingIsSentAndTheAppointmentStaysToRemind()
+        ' MessageMedia's balance is the credit codes held, and none is held.
+        Dim log As String = Nothing
+        Dim out = Sent(log, "C10", "C7", "2", "C20", "MESSAGEMEDIA")
+
+        Assert.DoesNotContain(out, Function(m) m.Contains("to=61412345678"))
+        Assert.Equal("False|False", Marks(sms))
+        Dim history = New XPCollection(Of AutoReminderHistory)(Practice(), CriteriaOperator.Parse("ClientGUID = ?", SmsClient))
+        Assert.Equal(CInt(ApplicationEnums.FailureReason.LoginFailedOrInsufficientCredit), Assert.Single(history).SMSResultCode)
+    End Sub
+
 End Class

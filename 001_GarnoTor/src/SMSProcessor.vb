@@ -358,6 +358,7 @@ Public Class SMSProcessor
                 End If
             Else
                 ' we must count the successful calls.. 
+                successfullySent.Add(ReminderToSend.AppointmentGUID)
                 Main.logCommand(ReminderToSend.Client.ClientFirstLastName, True, " successfully sent reminder")
                 Return True
             End If
