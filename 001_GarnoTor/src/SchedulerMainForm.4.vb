@@ -42,7 +42,7 @@ Partial Public Class SchedulerMainForm
 
         ' The password may be blank only for MessageMedia; login and provider are always required.
         ' And/Or do not short-circuit, so every operand is evaluated.
-        If (String.IsNullOrWhiteSpace(txtSMSPassword.EditValue) And (txtSMSProvider.EditValue <> "MessageMedia")) Or String.IsNullOrWhiteSpace(txtSMSLogin.EditValue) Or String.IsNullOrWhiteSpace(txtSMSProvider.EditValue) Then
+        If (String.IsNullOrWhiteSpace(txtSMSPassword.EditValue) And (txtSMSProvider.EditValue <> SMSProviders.MessageMedia)) Or String.IsNullOrWhiteSpace(txtSMSLogin.EditValue) Or String.IsNullOrWhiteSpace(txtSMSProvider.EditValue) Then
             DevExpress.XtraEditors.XtraMessageBox.Show("Please fill in your SMS details.", "", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         Else
