@@ -34,6 +34,8 @@ Public Class SMSInfoSMSGlobal
             Dim reader As New StreamReader(dataStream, System.Text.Encoding.UTF8)
             ' Read the content
             Dim responseFromServer As String = reader.ReadToEnd()
+            ' Closing the response frees its connection; the few a host allows are otherwise used up.
+            response.Close()
 
             'look only for the the first sms id
             'There must be only on id for the sms sent
