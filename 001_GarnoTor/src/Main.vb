@@ -735,7 +735,7 @@ Module Main
 
                     Dim AttachmentName As String = ""
                     ' create an empty attachment and record it in the Attachment property of the uEmail class
-                    uemail.Attachment = New Attachment(AttachmentName)
+                    uemail.Attachment = New Attachment(New MemoryStream(), AttachmentName)
 
                     uemail.Sendername = My.Resources.C63
 
