@@ -317,12 +317,17 @@ Public Class SettingsWindowTests
     Public Sub TheHiddenOnlineBookingButtonsUpdateTheScheduleAndSyncTheAppointments()
         Const P As Integer = 9203
         Dim uow = Practice()
-        For Each o As PersistentBase In New XPCollection(Of Appointments)(uow, CriteriaOperator.Parse("PractitionerID = ?", P)).Cast(Of PersistentBase).
-                Concat(New XPCollection(Of PractitionerSchedule)(uow, CriteriaOperator.Parse("ResourceID = ?", P))).ToList()
-            o.Delete()
-        Next
-        Dim u As Users = If(uow.GetObjectByKey(Of Users)(P), New Users(uow) With {.UserID = P})
-        u.UserFirstname = "Window" : u.UserLastName = "Practitioner" : u.OnlineBookingEnabled = True : u.OnlineBookingDefaultDuration = 30
+        ' The practitioner with online booking and no appointments or availability; switched off afterwards.
+        Dim practitioner = Sub(bookable As Boolean)
+                               For Each o As PersistentBase In New XPCollection(Of Appointments)(uow, CriteriaOperator.Parse("PractitionerID = ?", P)).Cast(Of PersistentBase).
+                                       Concat(New XPCollection(Of PractitionerSchedule)(uow, CriteriaOperator.Parse("ResourceID = ?", P))).ToList()
+                                   o.Delete()
+                               Next
+                               Dim u As Users = If(uow.GetObjectByKey(Of Users)(P), New Users(uow) With {.UserID = P})
+                               u.UserFirstname = "Window" : u.UserLastName = "Practitioner" : u.OnlineBookingEnabled = bookable : u.OnlineBookingDefaultDuration = 30
+                               uow.CommitChanges()
+                           End Sub
+        practitioner(True)
         Dim day = Today.AddDays(1)
         Dim a As New PractitionerSchedule(uow) With {.ResourceID = P, .Location = CStr(P), .Subject = "Online", .StartDate = day.AddHours(9), .EndDate = day.AddHours(12)}
         Dim appt As New Appointments(uow) With {.AppointmentGUID = Guid.NewGuid, .PractitionerID = P, .LabelID = P, .StatusID = 1, .ClientGUID = Guid.NewGuid,
@@ -332,13 +337,17 @@ Public Class SettingsWindowTests
         Dim online As New UnitOfWork(XpoDefault.GetDataLayer(MySqlConnectionProvider.GetConnectionString(s.OnlineBookingServer, s.OnlineBookingUsername, s.OnlineBookingPassword, s.OnlineBookingDatabase), AutoCreateOption.None))
         Dim texts = Function(sql As String) online.ExecuteQuery(sql, {"@p0"}, {P}).ResultSet(0).Rows.Select(Function(r) Convert.ToString(r.Values(0)))
 
-        Dim w = Open()
-        Assert.False(w.btnUpdatePractitionerSchedules.Visible OrElse w.btnSyncAppointments.Visible)
-        Expect("OK", "OK")
-        RaiseClick(w.btnUpdatePractitionerSchedules)
-        Assert.Equal({Format(day, "yyyy-MM-dd") & "|09:00|12:00"}, texts("SELECT CONCAT_WS('|', date1, start_time, end_time) FROM dates WHERE calendar_id = @p0 AND is_dayoff = 0"))
-        RaiseClick(w.btnSyncAppointments)
-        Assert.Contains(appt.AppointmentGUID.ToString(), texts("SELECT m.GUID FROM mpappointments m JOIN booking_slots s ON s.id = m.booking_id WHERE s.calendar_id = @p0"))
+        Try
+            Dim w = Open()
+            Assert.False(w.btnUpdatePractitionerSchedules.Visible OrElse w.btnSyncAppointments.Visible)
+            Expect("OK", "OK")
+            RaiseClick(w.btnUpdatePractitionerSchedules)
+            Assert.Equal({Format(day, "yyyy-MM-dd") & "|09:00|12:00"}, texts("SELECT CONCAT_WS('|', date1, start_time, end_time) FROM dates WHERE calendar_id = @p0 AND is_dayoff = 0"))
+            RaiseClick(w.btnSyncAppointments)
+            Assert.Contains(appt.AppointmentGUID.ToString(), texts("SELECT m.GUID FROM mpappointments m JOIN booking_slots s ON s.id = m.booking_id WHERE s.calendar_id = @p0"))
+        Finally
+            practitioner(False)
+        End Try
         Assert.Equal({"", ""}, Captions)
     End Sub
 
