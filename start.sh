@@ -3,8 +3,10 @@
 # Mono with the given switches (none: the settings window, under xvfb-run when there is no display).
 set -euo pipefail
 cd "$(dirname "$0")"
-export MONO_IOMAP=all http_proxy=http://127.0.0.1:18080
+export MONO_IOMAP=all
 dotnet build 001_GarnoTor/src/App.vbproj -nologo -v q -clp:ErrorsOnly
+# The program reaches the SMS gateway stand-in as its proxy; the build above reaches NuGet without it.
+export http_proxy=http://127.0.0.1:18080
 bash stubs/services.sh start
 trap 'bash stubs/services.sh stop' EXIT
 run=(mono)
