@@ -205,6 +205,12 @@ Public Class DORVAROTests
         Assert.Matches("^\*\*\*Online Cancellation - .+\*\*\*\r\nDi Eng$", a.AppointmentNotes)
         Assert.Equal("Slot Not currently Booked", book.CancelAppointment(free(0).ApptID, "Di Eng"))
         Assert.Equal("Online Booking Slot not Found", book.CancelAppointment(-1, "Di Eng"))
+        ' The cancelled time is free again: offered as a new slot that can be booked, and not approved.
+        Dim again = Assert.Single(SlotsOf(7), Function(x) x.AppointmentTime = At(7, "09:00") AndAlso x.ApptID <> free(0).ApptID)
+        Assert.Equal("0", book.BookAppointment(again.ApptID, "Fay Gill"))
+        Dim table As DataTable = Nothing
+        book.GetAllBookedAppointments(DayText(7), 1, table)
+        Assert.False(CBool(table.Select("AppointmentGUID = '" & s.AppointmentGUID.ToString() & "'").Single()("Approved")))
     End Sub
 
     <Fact>

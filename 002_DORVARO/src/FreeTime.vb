@@ -113,8 +113,9 @@ Imports System.Text
         Return New Appointment With {.Start = fromDate, .End = toDate, .Location = location}
     End Function
 
+    ''' <summary>Cancelled in the practice, or by the library's CancelAppointment (status 7).</summary>
     Private Shared Function IsCancelled(a As Appointment) As Boolean
-        Return CBool(a.CustomFields("AppointmentCancelled"))
+        Return CBool(a.CustomFields("AppointmentCancelled")) OrElse CInt(a.Status) = 7
     End Function
 
     ''' <summary>The same number for the same practitioner, location, start and end on every run.</summary>
