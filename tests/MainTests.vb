@@ -49,6 +49,12 @@ Public Class MainTests
     End Sub
 
     <Fact>
+    Public Sub APracticeServerThatDoesNotAnswerIsLoggedAndNothingRuns()
+        Dim log = RunProgram("/server", "127.0.0.1,1", "C10", "C7", "2")
+        Assert.Contains("C29", log)
+    End Sub
+
+    <Fact>
     Public Sub HelpPrintsTheUsageAndRunsNothing()
         Assert.Equal("C25", RunProgram("c24", "/CHECKSMSREPLIES"))
     End Sub

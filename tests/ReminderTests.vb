@@ -131,6 +131,20 @@ Public Class ReminderTests
     End Sub
 
     <Fact>
+    Public Sub TheProviderAsTheWindowSavesItSendsAndARunWithNoNoticeAddressEndsWell()
+        Dim uow = Practice()
+        Dim s = uow.GetObjectByKey(Of AutoReminderSettings)(1)
+        s.SMSProvider = SMSProviders.Auspost : s.AutoReminderNotifyEmail = ""
+        uow.CommitChanges()
+        Dim log As String = Nothing
+        Dim out = Sent(log, "C10", "C7", "2")
+
+        Assert.Single(out, Function(m) m.Contains("to=61412345678" & vbLf) AndAlso m.Contains("text=Reminder 3"))
+        Assert.DoesNotContain(out, Function(m) m.Contains("Sam Test"))
+        Assert.Equal("True|False", Marks(sms))
+    End Sub
+
+    <Fact>
     Public Sub WithoutSmsCreditNothingIsSentAndTheAppointmentStaysToRemind()
         ' MessageMedia's balance is the credit codes held, and none is held.
         Dim log As String = Nothing

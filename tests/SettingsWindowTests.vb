@@ -212,16 +212,20 @@ Public Class SettingsWindowTests
         Expect("Yes", "OK")
         Dim started = Children(Sub() Press(w.btnSendRemindersNow))
 
-        Assert.Equal({"Send Reminders Now", "Reminders Complete"}, Captions)
+        Assert.Equal({"Send Reminders Now", "(run ended)", "Reminders Complete"}, Captions)
         Dim args = started.Single(Function(a) a.Contains(Application.ExecutablePath))
         Assert.Equal({"/server", "127.0.0.1,14330", "/database", "myPractice", Global.My.Resources.Resources.C10}, args.Skip(Array.IndexOf(args, Application.ExecutablePath) + 1))
     End Sub
 
+    Private Declare Function kill Lib "libc" (pid As Integer, signal As Integer) As Integer
+    Const SIGSTOP As Integer = 19
+
     ''' <summary>
     ''' The arguments of each program this process starts while the action runs (read from /proc), each
-    ''' ended once seen: under the tests the window's own program is the test runner.
+    ''' held for a second once seen, then ended and noted in Captions as "(run ended)": under the tests
+    ''' the window's own program is the test runner.
     ''' </summary>
-    Private Shared Function Children(action As Action) As List(Of String())
+    Private Function Children(action As Action) As List(Of String())
         Dim seen As New Dictionary(Of String, String()), done = False
         Dim own = File.ReadAllText("/proc/self/cmdline")
         Dim watch = Threading.Tasks.Task.Run(
@@ -235,6 +239,9 @@ Public Class SettingsWindowTests
                                 Dim args = File.ReadAllText("/proc/" & pid & "/cmdline")
                                 If args = own OrElse args = "" OrElse seen.ContainsKey(pid) Then Continue For
                                 seen(pid) = args.TrimEnd(ChrW(0)).Split(ChrW(0))
+                                kill(CInt(pid), SIGSTOP)
+                                Threading.Thread.Sleep(1000)
+                                Captions.Add("(run ended)")
                                 Process.GetProcessById(CInt(pid)).Kill()
                             Next
                         Catch ex As Exception
@@ -252,6 +259,7 @@ Public Class SettingsWindowTests
     Public Sub UpdateScheduleRegistersTheTasksThatTheNextLoadShows()
         Dim w = Open()
         w.sch1Time.Time = Today.AddHours(21)
+        w.sch2Time.Time = Today.AddHours(22)
         w.chkSch1Enabled.Checked = True
         w.chkSch2Enabled.Checked = False
         Press(w.btnUpdateSchedule)
@@ -266,8 +274,14 @@ Public Class SettingsWindowTests
                          CType(ts.FindTask("myPractice Schedule 1").Definition.Actions(0), ExecAction).Arguments)
         End Using
 
+        ' The disabled schedule keeps its time, and saving again keeps every task.
         w = Open()
-        Assert.Equal({"21:00", "True", "False"}, {w.sch1Time.Time.ToString("HH:mm"), CStr(w.chkSch1Enabled.Checked), CStr(w.chkSch2Enabled.Checked)})
+        Assert.Equal({"21:00", "True", "22:00", "False"}, {w.sch1Time.Time.ToString("HH:mm"), CStr(w.chkSch1Enabled.Checked), w.sch2Time.Time.ToString("HH:mm"), CStr(w.chkSch2Enabled.Checked)})
+        Press(w.btnUpdateSchedule)
+        Assert.Empty(Captions)
+        Using ts As New TaskService
+            Assert.Equal(6, ts.RootFolder.SubFolders.Single(Function(f) f.Name = "myPractice").Tasks.Count)
+        End Using
     End Sub
 
     <Fact>
@@ -309,6 +323,37 @@ Public Class SettingsWindowTests
             Using key = Registry.LocalMachine.OpenSubKey("Software\symeLin\myPractice", True)
                 key.DeleteValue("SMSProvider", False)
                 key.DeleteValue("SMSGlobalReplies", False)
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TestSmsAtTheLowestLicenceLevelSendsThroughTheListsProvider()
+        Dim values As New Dictionary(Of String, String) From {{"SMSProvider", "MessageMedia"}, {"SMSGlobalReplies", "0"},
+            {"SMSAUUsername", CryptorEngine.Encrypt("practice", True)}, {"SMSAUPassword", CryptorEngine.Encrypt("secret", True)}}
+        Dim row = If(SMSProcessor.GetAutoReminderSettings(), SMSProcessor.CreateAutoReminderSettings())
+        row.SMSProvider = ""
+        SMSProcessor.SaveAutoReminderSettings(row)
+        File.WriteAllText(Folder("sms", "balance"), "100")
+        Dim before = Directory.GetFiles(Folder("sms", "sent"))
+        Try
+            For Each v In values
+                Registry.SetValue(Legacy, v.Key, v.Value)
+            Next
+            Dim w = Open()
+            Assert.Equal({SMSProviders.Auspost, "practice"}, {w.txtSMSProvider.Text, w.txtSMSLogin.Text})
+            Expect("OK|0412345678", "OK")
+            Press(w.btnTestSMS)
+
+            Assert.Equal({"Enter your mobile number", "Completed"}, Captions)
+            Dim sent = File.ReadAllText(Directory.GetFiles(Folder("sms", "sent")).Except(before).Single())
+            Assert.Contains("to=412345678" & vbLf, sent)
+            Assert.Contains("text=" & FROM_SCHEDULER, sent)
+        Finally
+            Using key = Registry.LocalMachine.OpenSubKey("Software\symeLin\myPractice", True)
+                For Each v In values
+                    key.DeleteValue(v.Key, False)
+                Next
             End Using
         End Try
     End Sub

@@ -863,7 +863,9 @@ Module Main
             arnh.SentTo = Notifyemail
 
 
-            SMSProcessor.SendEmailNotify(emailNotifyRecipients, Body & ResultBody)
+            If Not IsNothing(emailNotifyRecipients) Then
+                SMSProcessor.SendEmailNotify(emailNotifyRecipients, Body & ResultBody)
+            End If
 
             ' The history row is committed only after the notice call returns, so an exception
             ' there leaves no history record.

@@ -200,7 +200,7 @@ Partial Public Class SchedulerMainForm
                 ' argument; a server typed as srv"01 is passed as /server "srv01".
                 Process.Start(New ProcessStartInfo() With {.FileName = Application.ExecutablePath, _
                                                            .Arguments = String.Format("/server ""{0}"" /database ""{1}"" {2}", txtSQLServer.Text.Replace("""", ""), txtDBName.Text.Replace("""", ""), My.Resources.C10), _
-                                                           .WindowStyle = ProcessWindowStyle.Hidden})
+                                                           .WindowStyle = ProcessWindowStyle.Hidden}).WaitForExit()
 
                 XtraMessageBox.Show("Reminders run has completed." & vbNewLine & vbNewLine & _
                                     "Please check the SMS logs and Reminders screen to see what was sent." & vbNewLine _

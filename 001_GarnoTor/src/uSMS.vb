@@ -50,11 +50,12 @@ Public Class uSMS
             Password = SMSPASSWORD
         End If
 
-        ' Only these three names select a provider object.
+        ' Only these names select a provider object: the settings window saves SMS Central and
+        ' SMS Global under the names of its list.
         Select Case _SMSProvider
-            Case "SMSCENTRAL"
+            Case "SMSCENTRAL", SMSProviders.Central
                 SMS = New SMSInfoSMSCentral(Me)
-            Case "SMSGLOBAL"
+            Case "SMSGLOBAL", SMSProviders.Auspost
                 SMS = New SMSInfoSMSGlobal(Me)
             Case "MESSAGEMEDIA"
                 SMS = New SMSInfoMessageMedia(Me)

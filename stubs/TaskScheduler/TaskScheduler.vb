@@ -117,11 +117,13 @@ Namespace Microsoft.Win32.TaskScheduler
             End Get
         End Property
 
-        ''' <summary>The earliest time after now at which an enabled trigger fires; DateTime.MinValue when none will.</summary>
+        ''' <summary>
+        ''' The earliest time after now at which a trigger fires, for a disabled task or trigger too (the
+        ''' settings window shows it as the task's time of day); DateTime.MinValue when none will.
+        ''' </summary>
         Public ReadOnly Property NextRunTime As DateTime
             Get
-                If Not Enabled Then Return DateTime.MinValue
-                Dim times = Definition.Triggers.Where(Function(tr) tr.Enabled).Select(Function(tr) tr.NextAfter(DateTime.Now)).Where(Function(d) d <> DateTime.MinValue).ToList()
+                Dim times = Definition.Triggers.Select(Function(tr) tr.NextAfter(DateTime.Now)).Where(Function(d) d <> DateTime.MinValue).ToList()
                 Return If(times.Count = 0, DateTime.MinValue, times.Min())
             End Get
         End Property

@@ -132,7 +132,15 @@ Namespace DevExpress.Xpo
             _connectionString = String.Join(";", parts)
             _dictionary = dictionary
             _option = autoCreateOption
+            ' Connects once as it is made, so a server that cannot be reached fails here.
+            Using cn = Connection()
+                cn.Open()
+            End Using
         End Sub
+
+        Private Function Connection() As DbConnection
+            Return If(IsMySql, DirectCast(New MySqlConnector.MySqlConnection(_connectionString), DbConnection), New SqlConnection(_connectionString))
+        End Function
 
         Public ReadOnly Property Dictionary As ReflectionDictionary Implements IDataLayer.Dictionary
             Get
@@ -161,7 +169,7 @@ Namespace DevExpress.Xpo
 
         Private Function Run(Of R)(sql As String, names As IList(Of String), values As IList(Of Object), action As Func(Of DbCommand, R)) As R
             Trace.WriteLine(sql, "XPO")
-            Using cn As DbConnection = If(IsMySql, DirectCast(New MySqlConnector.MySqlConnection(_connectionString), DbConnection), New SqlConnection(_connectionString))
+            Using cn = Connection()
                 cn.Open()
                 Using cmd = cn.CreateCommand()
                     cmd.CommandText = sql
