@@ -183,18 +183,26 @@ Public Class SettingsWindowTests
         Dim values As New Dictionary(Of String, String) From {{"SMTPServer", "mail.legacy.example"}, {"SMTPPort", "587"}, {"SMTPUsername", "legacy"},
             {"SMSProvider", "MESSAGEMEDIA"}, {"MessageMediaUsername", "mm-legacy"}, {"MessageMediaCheckReplies", "True"}, {"SMSHeader", "Legacy"},
             {"UserEmailAddress", "legacy@practice.example"}, {"OnlineBookingServer", "web.legacy.example"}}
-        Try
-            For Each v In values
-                Registry.SetValue(Legacy, v.Key, v.Value)
-            Next
-            Dim w = Open()
-            Expect("Yes")
-            Press(w.btnLoadFromRegistry)
+        WithLegacySettings(values,
+            Sub()
+                Dim w = Open()
+                Expect("Yes")
+                Press(w.btnLoadFromRegistry)
 
-            Assert.Equal({"Load from the Registry"}, Captions)
-            Assert.Equal({"mail.legacy.example", "587", "legacy", "MessageMedia API", "mm-legacy", "", "Legacy", "legacy@practice.example", "web.legacy.example"},
-                         {w.txtSMTPServer.Text, w.txtPort.Text, w.txtSMTPUser.Text, w.txtSMSProvider.Text, w.txtSMSLogin.Text, w.txtSMSPassword.Text, w.txtSMSFrom.Text, w.txtEmailFrom.Text, w.txtOnlineBookingServer.Text})
-            Assert.Equal(SMSReplyStatus.Enabled, CType(w.rgrpSMSGlobalReplies.EditValue, SMSReplyStatus))
+                Assert.Equal({"Load from the Registry"}, Captions)
+                Assert.Equal({"mail.legacy.example", "587", "legacy", "MessageMedia API", "mm-legacy", "", "Legacy", "legacy@practice.example", "web.legacy.example"},
+                             {w.txtSMTPServer.Text, w.txtPort.Text, w.txtSMTPUser.Text, w.txtSMSProvider.Text, w.txtSMSLogin.Text, w.txtSMSPassword.Text, w.txtSMSFrom.Text, w.txtEmailFrom.Text, w.txtOnlineBookingServer.Text})
+                Assert.Equal(SMSReplyStatus.Enabled, CType(w.rgrpSMSGlobalReplies.EditValue, SMSReplyStatus))
+            End Sub)
+    End Sub
+
+    ''' <summary>Runs the action with the values in the legacy registry key, removed again afterwards.</summary>
+    Private Shared Sub WithLegacySettings(values As Dictionary(Of String, String), action As Action)
+        For Each v In values
+            Registry.SetValue(Legacy, v.Key, v.Value)
+        Next
+        Try
+            action()
         Finally
             Using key = Registry.LocalMachine.OpenSubKey("Software\symeLin\myPractice", True)
                 For Each v In values
@@ -336,26 +344,18 @@ Public Class SettingsWindowTests
         SMSProcessor.SaveAutoReminderSettings(row)
         File.WriteAllText(Folder("sms", "balance"), "100")
         Dim before = Directory.GetFiles(Folder("sms", "sent"))
-        Try
-            For Each v In values
-                Registry.SetValue(Legacy, v.Key, v.Value)
-            Next
-            Dim w = Open()
-            Assert.Equal({SMSProviders.Auspost, "practice"}, {w.txtSMSProvider.Text, w.txtSMSLogin.Text})
-            Expect("OK|0412345678", "OK")
-            Press(w.btnTestSMS)
+        WithLegacySettings(values,
+            Sub()
+                Dim w = Open()
+                Assert.Equal({SMSProviders.Auspost, "practice"}, {w.txtSMSProvider.Text, w.txtSMSLogin.Text})
+                Expect("OK|0412345678", "OK")
+                Press(w.btnTestSMS)
 
-            Assert.Equal({"Enter your mobile number", "Completed"}, Captions)
-            Dim sent = File.ReadAllText(Directory.GetFiles(Folder("sms", "sent")).Except(before).Single())
-            Assert.Contains("to=412345678" & vbLf, sent)
-            Assert.Contains("text=" & FROM_SCHEDULER, sent)
-        Finally
-            Using key = Registry.LocalMachine.OpenSubKey("Software\symeLin\myPractice", True)
-                For Each v In values
-                    key.DeleteValue(v.Key, False)
-                Next
-            End Using
-        End Try
+                Assert.Equal({"Enter your mobile number", "Completed"}, Captions)
+                Dim sent = File.ReadAllText(Directory.GetFiles(Folder("sms", "sent")).Except(before).Single())
+                Assert.Contains("to=412345678" & vbLf, sent)
+                Assert.Contains("text=" & FROM_SCHEDULER, sent)
+            End Sub)
     End Sub
 
     <Fact>
