@@ -128,6 +128,11 @@ Public Class DORVAROTests
         uow.CommitChanges()
         Assert.Equal({"09:00", "09:30", "10:45", "11:15", "13:00", "14:20"}, SlotsOf(0).Select(Function(s) s.AppointmentTime.ToString("HH:mm")))
         Assert.Equal(ids.Take(5), SlotsOf(0).Select(Function(s) s.ApptID).Take(5))
+        ' Availability entered twice: a later sync keeps its slots and adds no more.
+        Available(uow, P, 9, 9, 10) : Available(uow, P, 9, 9, 10)
+        uow.CommitChanges()
+        Dim twice = SlotsOf(9).Count
+        Assert.Equal(twice, SlotsOf(9).Count)
     End Sub
 
     <Fact>
@@ -170,6 +175,7 @@ Public Class DORVAROTests
         Assert.Equal(2, s.OnlineBookingStatusID)
         Dim a = Appointment(s.AppointmentGUID)
         Assert.Equal({CObj(At(2, "09:00")), At(2, "09:30"), P, "Bo Chen", 1}, {a.AppointmentStartTime, a.AppointmentEndTime, a.PractitionerID, a.AppointmentNotes, a.StatusID})
+        Assert.DoesNotContain(SlotsOf(2), Function(x) x.ApptID = free(0).ApptID)
         Assert.Equal("Slot No Longer Available", book.BookAppointment(free(0).ApptID, "Someone else"))
         Assert.Equal("Slot not Found", book.BookAppointment(-1, "Someone else"))
         ' A slot still in the pool whose time the practice has since given away.
@@ -221,6 +227,9 @@ Public Class DORVAROTests
         Assert.Equal("0", book.CancelAppointment(request))
         Assert.Equal(5, Slot(free(0).ApptID).OnlineBookingStatusID)
         Assert.Equal(7, Appointment(request.AppointmentGUID).StatusID)
+        ' The cancelled time, offered again as a new slot, can be booked by its details.
+        SlotsOf(8)
+        Assert.NotEqual("", book.BookAppointment(request))
         request.AppointmentGUID = Guid.NewGuid
         Assert.Equal("Slot not Found", book.CancelAppointment(request))
     End Sub

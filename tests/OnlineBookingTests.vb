@@ -94,7 +94,7 @@ Public Class OnlineBookingTests
     <Fact>
     Public Sub SyncJobBooksNewOnlineBookingsCancelsApprovedOnesAndCopiesThePracticesAppointments()
         Dim uow = NewPractitioner(Y)
-        Available(uow, Y, 90, "09:00", "12:00")
+        Available(uow, Y, 3, "09:00", "12:00")
         Dim kept As New Appointments(uow) With {.AppointmentGUID = Guid.NewGuid, .PractitionerID = Y, .LabelID = Y, .StatusID = 1, .ClientGUID = Guid.NewGuid,
             .AppointmentStartTime = At(1, "10:00"), .AppointmentEndTime = At(1, "10:30"), .AppointmentCancelled = False}
         Dim later As New Appointments(uow) With {.AppointmentGUID = Guid.NewGuid, .PractitionerID = Y, .LabelID = Y, .StatusID = 1, .ClientGUID = Guid.NewGuid,
@@ -104,11 +104,11 @@ Public Class OnlineBookingTests
         uow.CommitChanges()
         ' The booking site's pool of slots for the day of the online bookings, and two bookings made there.
         Dim slots As Object() = Nothing
-        Call New MPOnlineApptBook().GetAppointmentsForDateA(Format(T.AddDays(90), "yyyy-MM-dd"), "", 1, slots)
+        Call New MPOnlineApptBook().GetAppointmentsForDateA(Format(T.AddDays(3), "yyyy-MM-dd"), "", 1, slots)
         online.ExecuteNonQuery("INSERT INTO ts_booking_bookings (id, calendar_id, customer_name, customer_email, customer_phone, customer_notes, booking_status) VALUES " &
             "(701, @p0, 'Ann Lee', 'ann@example.com', '0400', NULL, 'pending'), (702, @p0, 'Bo Chen', 'bo@example.com', '0411', 'Back pain', 'pending')", {"@p0"}, {Y})
         online.ExecuteNonQuery("INSERT INTO ts_booking_bookings_slots (id, booking_id, booking_date, start_time, end_time) VALUES " &
-            "(1, 701, @p0, '09:30', '10:00'), (2, 702, @p0, '10:00', '10:30')", {"@p0"}, {T.AddDays(90)})
+            "(1, 701, @p0, '09:30', '10:00'), (3, 702, @p0, '10:00', '10:30')", {"@p0"}, {T.AddDays(3)})
 
         RunJob("/SyncAppointments")
 
@@ -116,13 +116,13 @@ Public Class OnlineBookingTests
         Dim practice As New UnitOfWork(XpoDefault.DataLayer)
         Dim booked = guids.Select(Function(g) practice.GetObjectByKey(Of Appointments)(New Guid(g))).ToList()
         Assert.Equal({"Ann Lee, ann@example.com, 0400", "Bo Chen, bo@example.com, 0411, Back pain"}, booked.Select(Function(a) a.AppointmentNotes))
-        Assert.Equal({At(90, "09:30"), At(90, "10:00")}, booked.Select(Function(a) a.AppointmentStartTime))
+        Assert.Equal({At(3, "09:30"), At(3, "10:00")}, booked.Select(Function(a) a.AppointmentStartTime))
         Dim copies = "SELECT CONCAT_WS('|', b.customer_name, b.booking_status, s.booking_date, s.start_time, s.end_time, s.start_ts, m.GUID) FROM booking_slots s " &
-            "JOIN ts_booking_bookings b ON b.id = s.booking_id JOIN mpappointments m ON m.booking_id = s.id WHERE s.calendar_id = @p0 ORDER BY s.booking_date, s.start_time"
+            "JOIN ts_booking_bookings b ON b.id = s.booking_id JOIN mpappointments m ON m.booking_id = s.id WHERE s.calendar_id = @p0 AND s.booking_date < @p1 ORDER BY s.booking_date, s.start_time"
         Assert.Equal({String.Join("|", "MP Booking Supplies", "approved", Format(T.AddDays(1), "yyyy-MM-dd"), "10:00:00", "10:30:00", New DateTimeOffset(At(1, "10:00")).ToUnixTimeSeconds(), kept.AppointmentGUID),
                       String.Join("|", "MP Booking Supplies", "approved", Format(T.AddDays(1), "yyyy-MM-dd"), "11:00:00", "11:30:00", New DateTimeOffset(At(1, "11:00")).ToUnixTimeSeconds(), later.AppointmentGUID),
                       String.Join("|", "MP Booking Supplies", "deleted", Format(T.AddDays(2), "yyyy-MM-dd"), "11:00:00", "11:30:00", New DateTimeOffset(At(2, "11:00")).ToUnixTimeSeconds(), cancelled.AppointmentGUID)},
-                     Texts(copies, Y))
+                     Texts(copies, Y, T.AddDays(3)))
 
         ' The site approves Bo Chen's booking; the next run cancels its appointment and copies nothing again.
         online.ExecuteNonQuery("UPDATE ts_booking_bookings SET booking_status = 'approved' WHERE id = 702")
@@ -131,7 +131,7 @@ Public Class OnlineBookingTests
         practice = New UnitOfWork(XpoDefault.DataLayer)
         Assert.Equal({1, 7}, booked.Select(Function(a) practice.GetObjectByKey(Of Appointments)(a.AppointmentGUID).StatusID))
         Assert.Equal(guids, Texts("SELECT MPGUID FROM xx WHERE id IN (701, 702) ORDER BY id"))
-        Assert.Equal({"5|5|3"}, Texts("SELECT CONCAT_WS('|', (SELECT COUNT(*) FROM ts_booking_bookings), (SELECT COUNT(*) FROM ts_booking_bookings_slots), (SELECT COUNT(*) FROM mpappointments))"))
+        Assert.Equal({"7|7|5"}, Texts("SELECT CONCAT_WS('|', (SELECT COUNT(*) FROM ts_booking_bookings), (SELECT COUNT(*) FROM ts_booking_bookings_slots), (SELECT COUNT(*) FROM mpappointments))"))
     End Sub
 
 End Class

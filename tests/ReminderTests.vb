@@ -72,8 +72,8 @@ Module Outbox
 End Module
 
 ''' <summary>
-''' Process reminders (C10) as the scheduled task runs it, for tomorrow's appointments (days 2: the
-''' window ends at the start of that day) of an SMS client (9301) and an e-mail client (9302).
+''' Process reminders (C10) as the scheduled task runs it, for tomorrow's appointments (days 1: the
+''' window takes the whole of its last day) of an SMS client (9301) and an e-mail client (9302).
 ''' </summary>
 Public Class ReminderTests
     Shared ReadOnly SmsClient As New Guid("00000000-0000-0000-0000-000000009301"), MailClient As New Guid("00000000-0000-0000-0000-000000009302")
@@ -96,9 +96,9 @@ Public Class ReminderTests
     <Fact>
     Public Sub RemindersGoBySmsAndEmailAreRecordedAndMarkTheirAppointments()
         Dim log As String = Nothing
-        Dim out = Sent(log, "C10", "C7", "2")
+        Dim out = Sent(log, "C10", "C7", "1")
 
-        Assert.Single(out, Function(m) m.Contains("to=61412345678" & vbLf) AndAlso m.Contains("text=Reminder 3"))
+        Assert.Single(out, Function(m) m.Contains("to=61412345678" & vbLf) AndAlso m.Contains("text=Reminder 3" & vbLf))
         Assert.Single(out, Function(m) m.Contains("X-Envelope-To: mia@client.example") AndAlso m.Contains("Reminder 2"))
         Assert.Single(out, Function(m) m.Contains("X-Envelope-To: notify@practice.example") AndAlso m.Contains("Sam Test") AndAlso m.Contains("Mia Test"))
         Assert.Equal("True|False", Marks(sms))
@@ -121,7 +121,7 @@ Public Class ReminderTests
         Dim notice = Assert.Single(out)
         Assert.StartsWith("X-Envelope-From: reminders@practice.example" & vbCrLf & "X-Envelope-To: test@practice.example" & vbCrLf, notice)
         Assert.Contains("<td>0400999888</td><td>True</td><td>SMS</td><td>Sam Test</td>", notice)
-        Assert.Contains("<td>test@practice.example</td><td>True</td><td>SMS</td><td>Mia Test</td>", notice)
+        Assert.Contains("<td>test@practice.example</td><td>True</td><td>Email</td><td>Mia Test</td>", notice)
         Assert.Contains("TRUE" & sms.AppointmentGUID.ToString & "C40UPDATED", log)
         Assert.Equal("False|False", Marks(sms))
         Assert.Equal("False|False", Marks(mail))
@@ -154,6 +154,17 @@ Public Class ReminderTests
         Assert.Equal("False|False", Marks(sms))
         Dim history = New XPCollection(Of AutoReminderHistory)(Practice(), CriteriaOperator.Parse("ClientGUID = ?", SmsClient))
         Assert.Equal(CInt(ApplicationEnums.FailureReason.LoginFailedOrInsufficientCredit), Assert.Single(history).SMSResultCode)
+    End Sub
+
+    <Fact>
+    Public Sub HistoryRowsMadeBeforeOneCommitEachTakeTheirOwnKey()
+        Dim uow = Practice()
+        Dim first As New AutoReminderHistory(uow) With {.ClientGUID = SmsClient, .NotificationType = "SMS"}
+        Dim second As New AutoReminderHistory(uow) With {.ClientGUID = SmsClient, .NotificationType = "SMS"}
+        Dim notices = {New AutoReminderNotificationHistory(uow), New AutoReminderNotificationHistory(uow)}
+        uow.CommitChanges()
+        Assert.Equal(first.ARHID + 1, second.ARHID)
+        Assert.Equal(notices(0).ARNHID + 1, notices(1).ARNHID)
     End Sub
 
 End Class

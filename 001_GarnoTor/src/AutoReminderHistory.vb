@@ -250,8 +250,8 @@ Public Class AutoReminderHistory
     Public Overrides Sub AfterConstruction()
         MyBase.AfterConstruction()
 
-        ' This separate session reads only committed rows. New records not yet saved, in this or
-        ' any other session, are not counted.
+        ' This separate session reads only committed rows. New records not yet saved in this
+        ' session are counted below; those of other sessions are not.
         Dim ss As New Session(XpoDefault.DataLayer)
         ' Sorting by ARHID descending with TopReturnedObjects = 1 fetches only the highest key.
         ' For example, a maximum of 41 gives the new record 42.
@@ -266,6 +266,9 @@ Public Class AutoReminderHistory
         Else
             ARHID = 1
         End If
+        For Each pending As AutoReminderHistory In Session.GetObjectsToSave().OfType(Of AutoReminderHistory)()
+            If pending IsNot Me AndAlso pending.ARHID >= ARHID Then ARHID = pending.ARHID + 1
+        Next
         ' Releases the lookup session. Nothing loaded from it is used after this point.
         ss.Dispose()
     End Sub

@@ -162,7 +162,8 @@ Public Class AutoReminderNotificationHistory
     Public Overrides Sub AfterConstruction()
         MyBase.AfterConstruction()
 
-        ' This separate session reads only committed rows. Unsaved new records are not counted.
+        ' This separate session reads only committed rows. Unsaved new records of this session are
+        ' counted below; those of other sessions are not.
         Dim ss As New Session(XpoDefault.DataLayer)
 
         ' Sorting by ARNHID descending and taking one object returns only the highest key. For
@@ -179,6 +180,9 @@ Public Class AutoReminderNotificationHistory
             ' An empty table starts numbering at 1.
             _aRNHID = 1
         End If
+        For Each pending As AutoReminderNotificationHistory In Session.GetObjectsToSave().OfType(Of AutoReminderNotificationHistory)()
+            If pending IsNot Me AndAlso pending.ARNHID >= _aRNHID Then _aRNHID = pending.ARNHID + 1
+        Next
         ss.Dispose()
 
     End Sub

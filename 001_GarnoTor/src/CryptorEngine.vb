@@ -8,6 +8,8 @@ Public Class CryptorEngine
         Dim toEncryptArray As Byte() = UTF8Encoding.UTF8.GetBytes(toEncrypt)
         If String.IsNullOrEmpty(sk) Then
             sk = "asinglestring"
+            ' The default key is 13 bytes, too short for TripleDES, so it is always hashed.
+            useHashing = True
         End If
         If useHashing Then
             Dim hashmd5 As New MD5CryptoServiceProvider()
@@ -41,6 +43,8 @@ Public Class CryptorEngine
         Dim toEncryptArray As Byte() = Convert.FromBase64String(cipherString)
         If String.IsNullOrEmpty(sk) Then
             sk = "asinglestring"
+            ' The default key is 13 bytes, too short for TripleDES, so it is always hashed.
+            useHashing = True
         End If
         If useHashing Then
             'if hashing was used get the hash code with regards to your key

@@ -72,6 +72,7 @@ Public Class OnlineBookingMain
                 cn.slot_limit = 1
                 cn.is_dayoff = "False"
                 uow.CommitChanges()
+                uow.Dispose()
 
             Next
 
@@ -127,6 +128,7 @@ Public Class OnlineBookingMain
                             dt.slot_limit = 1
                             dt.is_dayoff = "1"
                             uowdt.CommitChanges()
+                            uowdt.Dispose()
                         End If
                     Next
                 End If
@@ -137,7 +139,7 @@ Public Class OnlineBookingMain
     Friend Sub SyncAppointments(ByVal DaysInFuture As Integer)
 
         ' Block out online bookings in MP, or cancel them in MP, as their state requires.
-        Dim dt2 As DevExpress.Xpo.DB.SelectedData = _uowDal.ExecuteQueryWithMetadata(String.Format("Select * From xx Where sta >= '{0}' and Cancelled = 0", DateAdd(DateInterval.Day, DaysInFuture, Today).ToString("yyyy-MM-dd")))
+        Dim dt2 As DevExpress.Xpo.DB.SelectedData = _uowDal.ExecuteQueryWithMetadata(String.Format("Select * From xx Where sta >= '{0}' and Cancelled = 0", Today.ToString("yyyy-MM-dd")))
         ' ExecuteQueryWithMetadata puts the column metadata in ResultSet(0), so the data rows are
         ' in ResultSet(1).
         For Each r As DevExpress.Xpo.DB.SelectStatementResultRow In dt2.ResultSet(1).Rows

@@ -405,7 +405,7 @@ Module Main
                                 End If
                             End If
 
-                            If Not ContactID.Equals(Guid.Empty) Then
+                            If Not ContactID.Equals(Guid.Empty) AndAlso Not IsNothing(uow.GetObjectByKey(Of Client)(ContactID)) Then
                                 'there is a valid contact record for the SMSID
                                 Dim co = uow.GetObjectByKey(Of Client)(ContactID)
                                 logCommand(My.Resources.C38, True, co.FullName)
@@ -472,7 +472,7 @@ Module Main
                             logCommand(ex.Message & My.Resources.C40 & ex.StackTrace, True, "")
                         End Try
                     End If
-
+                    uow.Dispose()
 
                 Next
             End If

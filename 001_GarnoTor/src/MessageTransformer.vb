@@ -39,7 +39,7 @@ Public Class MessageTransformer
                         Case "<LOCATIONADDRESS>"
                             If Not IsNothing(location) Then
                                 ReplaceWith = location.LocationAddressLine1
-                                If Not IsDBNull(location.LocationAddressLine2) Then
+                                If Not String.IsNullOrEmpty(location.LocationAddressLine2) Then
                                     ReplaceWith &= Environment.NewLine & location.LocationAddressLine2
                                 End If
                             End If
@@ -54,11 +54,14 @@ Public Class MessageTransformer
                             ReplaceWith = UserFullName
                         Case "<CLIENTNAMEFIRST>"
                             Using cSesh As New Session
-                                ReplaceWith = cSesh.FindObject(Of Client)(New BinaryOperator("ClientGUID", ReminderToSend.ClientGUID, BinaryOperatorType.Equal)).FirstName
+                                Dim client As Client = cSesh.FindObject(Of Client)(New BinaryOperator("ClientGUID", ReminderToSend.ClientGUID, BinaryOperatorType.Equal))
+                                If Not IsNothing(client) Then ReplaceWith = client.FirstName
                             End Using
                         Case "<PRACTITIONERFULL>"
                             Dim practitioner As Users = sesh.FindObject(Of Users)(New BinaryOperator(Users.Fields.UserID, ReminderToSend.PractitionerID, BinaryOperatorType.Equal))
-                            ReplaceWith = $"{practitioner.UserFirstname} {practitioner.UserLastName}"
+                            If Not IsNothing(practitioner) Then
+                                ReplaceWith = $"{practitioner.UserFirstname} {practitioner.UserLastName}"
+                            End If
                     End Select
                     ProcessReminderMessageResult = Replace(ProcessReminderMessageResult, SearchFor, ReplaceWith)
                 Next

@@ -66,7 +66,7 @@ Public Class SMSInfoSMSGlobal
             Return responseFromServer
         Catch ex As Exception
             request = Nothing
-            Return ex.Message
+            Return "ERROR: " & ex.Message
         End Try
     End Function
 
@@ -156,11 +156,11 @@ Public Class SMSInfoSMSGlobal
         Select Case replyOption
 
             Case 1 'No Reply
-                url = New Uri("")
+                url = New Uri(String.Format("http://www.smsglobal.co.za/http-api.php?{0}", String.Format("action=sendsms&username={0}&password={1}&to={2}&text={3}&from={4}&maxsplit=1", _Username, _Password, mobileNumber, escapedMessage, fromNumber)))
             Case 3
-                url = New Uri(String.Format("http://www.smsglobal.co.za/http-api.php?{0}", String.Format("action=sendsms&username={0}&password={1}{2}&to={3}&text={4}{2}&from={5}&maxsplit=1", _Username, _Password, usrInfo, mobileNumber, escapedMessage, fromNumber)))
+                url = New Uri(String.Format("http://www.smsglobal.co.za/http-api.php?{0}", String.Format("action=sendsms&username={0}&password={1}&userinfo={2}&to={3}&text={4}&from={5}&maxsplit=1", _Username, _Password, Uri.EscapeDataString(usrInfo), mobileNumber, escapedMessage, fromNumber)))
             Case Else
-                url = New Uri(String.Format("http://www.smsglobal.co.za/http-api.php?{0}", String.Format("action=sendsms&username={0}&password={1}{2}&to={3}&text={4}{2}&from={5}&maxsplit=1", _Username, _Password, _UserInfo, mobileNumber, escapedMessage, fromNumber)))
+                url = New Uri(String.Format("http://www.smsglobal.co.za/http-api.php?{0}", String.Format("action=sendsms&username={0}&password={1}&userinfo={2}&to={3}&text={4}&from={5}&maxsplit=1", _Username, _Password, _UserInfo, mobileNumber, escapedMessage, fromNumber)))
         End Select
 
         Main.logCommand("SMS request URL: " & url.GetLeftPart(UriPartial.Path), True, "")
@@ -228,7 +228,7 @@ Public Class SMSInfoSMSCentral
     End Function
 
     Public Function QueryMsgResult(ByVal sMSMsgID As String) As String Implements ISMSInfo.QueryMsgResult
-        Dim url As Uri = New Uri(String.Format("http://www.smsglobal.co.za/http-api.php?action=enquiry&username={0}&password={1}&messageid={2}", _Username, _Password, String.Format("http://www.smsglobal.co.za/http-api.php?action=replyenquiry&username={0}&messageid={1}", _Username, sMSMsgID)))
+        Dim url As Uri = New Uri(String.Format("http://www.smsglobal.co.za/http-api.php?action=enquiry&username={0}&password={1}&messageid={2}", _Username, _Password, sMSMsgID))
         Dim Rslt As String = RequestForResponse(url)
         Rslt = GetReturnCode(Rslt)
         Return Rslt
@@ -259,7 +259,7 @@ Public Class SMSInfoSMSCentral
 
         Main.logCommand("SMS Number: " & mobileNumber, True, "")
         requestUrl = New Uri(String.Format("http://www.smsglobal.co.za/http-api.php?{0}", String.Format("action=sendsms&username={0}&password={1}" &
-                                      "&from={5}&to={3}&text={4}{2}&maxsplit=2", {Username, Password, usrInfo, mobileNumber, escapedMessage, reply})))
+                                      "&from={5}&to={3}&text={4}&userinfo={2}&maxsplit=2", {Username, Password, Uri.EscapeDataString(usrInfo), mobileNumber, escapedMessage, reply})))
 
         Main.logCommand("SMS request URL: " & requestUrl.GetLeftPart(UriPartial.Path), True, "")
         If (IsNothing(requestUrl)) Then Return ""
@@ -309,7 +309,7 @@ Public Class SMSInfoSMSCentral
                 Return rslt
             End Using
 
-        Catch ex As WebException
+        Catch ex As WebException When ex.Response IsNot Nothing
             Using response As Stream = ex.Response.GetResponseStream()
                 Dim rslt As String = New StreamReader(response).ReadToEnd
                 Main.logCommand("Response: " & rslt, True, "")

@@ -232,7 +232,7 @@ Public Class SMSProcessor
                     _uow.CommitChanges()
                     Main.logCommand(String.Format("Sending reminder email to {0}", _sentTo), result, _reason.ToString)
                     msgToSend = msgToSend & String.Format("<tr><td>{0}</td><td>{1}</td><td>{2}</td><td>{3}</td><td>{4}</td></tr>",
-                                                          _sentTo, result, "SMS", RemindersToSend(i).Client.ClientFirstLastName, RemindersToSend(i).AppointmentStartTime.ToString
+                                                          _sentTo, result, "Email", RemindersToSend(i).Client.ClientFirstLastName, RemindersToSend(i).AppointmentStartTime.ToString
                       )
                     If i < count Then ThrottleSending()
                 Catch ex As Exception
@@ -252,10 +252,10 @@ Public Class SMSProcessor
     End Sub
     Shared _uow As UnitOfWork
     Private Shared Function GetSMSAppointments(ByVal DAYSTOPROCESS As Integer) As List(Of TaldaRo.RemindersToSend)
-        ' DeliveryType 3 selects SMS rows. The bounds run from today to today plus DAYSTOPROCESS,
-        ' compared as yyyy-MM-dd strings. For example, 3 covers today through the day three days
-        ' ahead.
-        Dim q As String = String.Format("SELECT * FROM RemindersToSend WHERE AppointmentStartTime >='{0}' AND AppointmentStartTime <='{1}' AND DeliveryType = 3", Format(Today, "yyyy-MM-dd"), Format(DateAdd(DateInterval.Day, DAYSTOPROCESS, Today), "yyyy-MM-dd"))
+        ' DeliveryType 3 selects SMS rows. The bounds run from today to before the day after today
+        ' plus DAYSTOPROCESS, compared as yyyy-MM-dd strings. For example, 3 covers today through
+        ' the whole day three days ahead.
+        Dim q As String = String.Format("SELECT * FROM RemindersToSend WHERE AppointmentStartTime >='{0}' AND AppointmentStartTime <'{1}' AND DeliveryType = 3", Format(Today, "yyyy-MM-dd"), Format(DateAdd(DateInterval.Day, DAYSTOPROCESS + 1, Today), "yyyy-MM-dd"))
         Dim rts As List(Of TaldaRo.RemindersToSend) = CType(_uow.GetObjectsFromQuery(Of TaldaRo.RemindersToSend)(q), List(Of TaldaRo.RemindersToSend))
         ' This loop only logs the list. The per-row Try keeps one unreadable Client from stopping
         ' the listing.
@@ -271,7 +271,7 @@ Public Class SMSProcessor
     End Function
     Private Shared Function GetEmailAppointments(ByVal DAYSTOPROCESS As Integer) As List(Of TaldaRo.RemindersToSend)
         ' DeliveryType 1 selects email rows. The date bounds are the same as for SMS.
-        Dim q As String = String.Format("SELECT * FROM RemindersToSend WHERE AppointmentStartTime >='{0}' AND AppointmentStartTime <='{1}' AND DeliveryType = 1", Format(Today, "yyyy-MM-dd"), Format(DateAdd(DateInterval.Day, DAYSTOPROCESS, Today), "yyyy-MM-dd"))
+        Dim q As String = String.Format("SELECT * FROM RemindersToSend WHERE AppointmentStartTime >='{0}' AND AppointmentStartTime <'{1}' AND DeliveryType = 1", Format(Today, "yyyy-MM-dd"), Format(DateAdd(DateInterval.Day, DAYSTOPROCESS + 1, Today), "yyyy-MM-dd"))
         Dim rts As List(Of TaldaRo.RemindersToSend) = CType(_uow.GetObjectsFromQuery(Of TaldaRo.RemindersToSend)(q), List(Of TaldaRo.RemindersToSend))
         For Each r As TaldaRo.RemindersToSend In rts
             Try
@@ -433,8 +433,8 @@ Public Class SMSProcessor
     Private Shared Sub UpdateAppointmentReminderInfo(ByVal TypeOfReminder As ReminderType, ByVal TestRun As Boolean)
         Using cmd As New SqlCommand
             Dim strBuilder As New SqlConnectionStringBuilder
-            strBuilder.UserID = "<db-user>"
-            strBuilder.Password = "<db-password>"
+            strBuilder.UserID = My.Settings.RemindersDBUsername
+            strBuilder.Password = My.Settings.RemindersDBPassword
             strBuilder.DataSource = Main.SQLINSTANCE
             strBuilder.InitialCatalog = Main.SQLDBNAME
             Dim dbc As New SqlConnection(strBuilder.ConnectionString)
@@ -544,6 +544,7 @@ Public Class SMSProcessor
                 MessageSubject = String.Empty
             End If
         End If
+        ss.Dispose()
     End Sub
 #End Region
     ''' <summary>

@@ -27,7 +27,7 @@ Public Class uEmail
     Private _SMTPPort As Int32 = 25
     Private _SMTPSendFromAddress As String
     Private _SMTPSendFromName As String
-    Private _SMTPTimeout As Int32 = 10000
+    Private _SMTPTimeout As Int32 = 10
     Private _SMTPPassword As String = ""
     Private _SMTPUsername As String = ""
     Private _SessionID As String
@@ -45,7 +45,7 @@ Public Class uEmail
 
     ''' <summary>
     ''' Server details come from application settings, and the sender name and address come from the
-    ''' practice's reminder settings. A zero port or timeout falls back to 25 or 10000. Returns
+    ''' practice's reminder settings. A zero port or timeout falls back to 25 or 10 seconds. Returns
     ''' False when the server, sender name or from address is empty or Nothing, although the values
     ''' are still stored.
     ''' </summary>
@@ -62,7 +62,7 @@ Public Class uEmail
         End If
         SMTPTimeout = My.Settings.SMTPTimeout
         If SMTPTimeout = 0 Then
-            SMTPTimeout = 10000
+            SMTPTimeout = 10
         End If
         UseSSL = My.Settings.SMTPUseSSL
         If SMTPServer = String.Empty OrElse
@@ -404,6 +404,8 @@ Public Class uEmail
 
         Catch ex As Exception
             Throw ex
+        Finally
+            objMessage.Dispose()
         End Try
         ' This sits after the Try block, so a failed send never reaches it.
         If TestMessage = False AndAlso IsEmail2SMS = False AndAlso _EmailMessageType <> EmailMessageType.Notification AndAlso _EmailMessageType <> EmailMessageType.Tasks Then AddToContactHistory()

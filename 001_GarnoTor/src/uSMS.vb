@@ -186,7 +186,7 @@ Public Class uSMS
             MessageID = SMS.SendMsg(Message, MobileNumber, HeaderFrom, ReplyOption)
         Catch ex As Exception
             logCommand("Error", False, String.Format("Error sending SMS to {0}: {1}", MobileNumber, ex.Message))
-            Return MessageID
+            Return "ERROR: " & ex.Message
         End Try
 
         ' Test sends and message IDs starting with "0" are left out of contact history.

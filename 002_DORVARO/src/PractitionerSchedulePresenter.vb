@@ -33,9 +33,11 @@ Imports DevExpress.Xpo.DB.Helpers
 
 #End Region
 
+  ' All three collections share this unit of work, so their objects come from one session.
+  Private CurrentUOW As UnitOfWork
+
   Private Sub GetData()
-    ' All three collections share this unit of work, so their objects come from one session.
-    Dim CurrentUOW As New UnitOfWork(XpoDefault.DataLayer)
+    CurrentUOW = New UnitOfWork(XpoDefault.DataLayer)
 
     PractitionerAvailabilityList = New XPCollection(Of PractitionerSchedule)(CurrentUOW)
     ' The window is half-open and time-free. Seven days loads the start date and the six days
@@ -51,9 +53,13 @@ Imports DevExpress.Xpo.DB.Helpers
 #Region "IDisposable Support"
 
   ''' <summary>
-  ''' Each list is cleared after disposal, so repeated calls do nothing.
+  ''' Each list and the unit of work are cleared after disposal, so repeated calls do nothing.
   ''' </summary>
   Public Sub Dispose() Implements IDisposable.Dispose
+    If CurrentUOW IsNot Nothing Then
+      CurrentUOW.Dispose()
+      CurrentUOW = Nothing
+    End If
     If PractitionerAvailabilityList IsNot Nothing Then
       PractitionerAvailabilityList.Dispose()
       PractitionerAvailabilityList = Nothing

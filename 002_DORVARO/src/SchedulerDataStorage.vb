@@ -195,9 +195,8 @@ Imports System.ComponentModel
         For a As Integer = avlblApptsDatatable.Rows.Count - 1 To 0 Step -1
             ' The filter is applied to the collection already loaded, which avoids a second query.
             onlineApptsCollection.Filter = New DevExpress.Data.Filtering.BinaryOperator("Hash", avlblApptsDatatable.Rows(a).Item("Hash"))
-            ' Only an exact single match removes the row. If two or more pool slots share the
-            ' hash, the row stays and another slot is added for it.
-            If onlineApptsCollection.Count = 1 Then 'Its already in the Online Booking Table, remove it from the Free Time Datatable
+            ' Any pool slot with the hash removes the row, so no second slot is added for it.
+            If onlineApptsCollection.Count > 0 Then 'Its already in the Online Booking Table, remove it from the Free Time Datatable
                 ' Walking the rows backwards keeps the indices still to be visited valid after a
                 ' removal.
                 avlblApptsDatatable.Rows.Remove(avlblApptsDatatable.Rows(a))
@@ -244,10 +243,9 @@ Imports System.ComponentModel
         'Before we query the information from the chedule storage, we need to synchronise the 'pool' of availability slots contained in the Online 
         ProcessExistingSlots()
 
-        ' The query does not filter on status, so booked and cancelled slots are returned too.
-        ' Both bounds are dates only and are inclusive. With DaysInFuture 7 the range runs from
+        ' Only slots still available (status 1) are returned. Both bounds are dates only and are inclusive. With DaysInFuture 7 the range runs from
         ' midnight of day D to midnight of D+7, so later slots on D+7 are left out.
-        Dim SQL As String = String.Format("SELECT  dbo.OnlineBooking.OnlineBookingID AS ApptID, dbo.OnlineBooking.AppointmentTime, dbo.OnlineBooking.AppointmentEndTime, dbo.OnlineBooking.Description, dbo.Locations.Location, dbo.Users.UserID AS PractitionerID, dbo.Users.UserFirstname + ' ' + dbo.Users.UserLastName AS Practitioner, '' AS PractitionerCode FROM dbo.OnlineBooking INNER JOIN dbo.Locations ON dbo.OnlineBooking.LocationID = dbo.Locations.LocationID INNER JOIN dbo.Users ON dbo.OnlineBooking.PractitionerID = dbo.Users.UserID  WHERE dbo.OnlineBooking.AppointmentTime >= '{0}'   AND dbo.OnlineBooking.AppointmentTime <= '{1}' ", Format(_appointmentDate, "yyyy-MM-dd"), Format(DateAdd(DateInterval.Day, _daysInFuture, _appointmentDate), "yyyy-MM-dd"))
+        Dim SQL As String = String.Format("SELECT  dbo.OnlineBooking.OnlineBookingID AS ApptID, dbo.OnlineBooking.AppointmentTime, dbo.OnlineBooking.AppointmentEndTime, dbo.OnlineBooking.Description, dbo.Locations.Location, dbo.Users.UserID AS PractitionerID, dbo.Users.UserFirstname + ' ' + dbo.Users.UserLastName AS Practitioner, '' AS PractitionerCode FROM dbo.OnlineBooking INNER JOIN dbo.Locations ON dbo.OnlineBooking.LocationID = dbo.Locations.LocationID INNER JOIN dbo.Users ON dbo.OnlineBooking.PractitionerID = dbo.Users.UserID  WHERE dbo.OnlineBooking.OnlineBookingStatusID = 1 AND dbo.OnlineBooking.AppointmentTime >= '{0}'   AND dbo.OnlineBooking.AppointmentTime <= '{1}' ", Format(_appointmentDate, "yyyy-MM-dd"), Format(DateAdd(DateInterval.Day, _daysInFuture, _appointmentDate), "yyyy-MM-dd"))
         Console.WriteLine(SQL)
         Dim startDay As UnitOfWork = New UnitOfWork(XpoDefault.DataLayer)
 
@@ -423,15 +421,15 @@ Imports System.ComponentModel
 
         Dim BackendUofW As UnitOfWork = New UnitOfWork(XpoDefault.DataLayer)
 
-        ' Several slots can match. Only the first in collection order is checked, and its status
-        ' alone decides the result.
+        ' Several slots can match. The first still available is taken, else the first, whose
+        ' status then decides the result.
         Dim onlineBookingColleciton As XPCollection(Of OnlineBooking) = New XPCollection(Of OnlineBooking)(BackendUofW, DevExpress.Data.Filtering.CriteriaOperator.Parse("PractitionerID = ? AND AppointmentTime = ? AND AppointmentEndTime = ?", mpob.PractitionerID, mpob.AppointmentStartTime, mpob.AppointmentEndTime))
         Dim onlineBookingOBJ As OnlineBooking
 
         If onlineBookingColleciton.Count = 0 Then
             Return "Slot not Found"
         Else
-            onlineBookingOBJ = onlineBookingColleciton.Object(0)
+            onlineBookingOBJ = If(onlineBookingColleciton.FirstOrDefault(Function(s) s.OnlineBookingStatusID = 1), onlineBookingColleciton.Object(0))
         End If
 
         Dim myPracticeAppt As Appointments

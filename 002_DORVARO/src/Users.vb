@@ -882,7 +882,7 @@ End Sub
         End Property
         Public ReadOnly Property UserHealthCareProviderID() As DevExpress.Data.Filtering.OperandProperty
             Get
-                Return New DevExpress.Data.Filtering.OperandProperty(MyBase.GetNestedName("UserHealthCareProviderID"))
+                Return New DevExpress.Data.Filtering.OperandProperty(MyBase.GetNestedName("UserHealthProviderID"))
             End Get
         End Property
         Public ReadOnly Property UserSMSTemplate() As DevExpress.Data.Filtering.OperandProperty

@@ -58,6 +58,11 @@ Namespace DevExpress.Xpo
             NewObjects.Add(obj)
         End Sub
 
+        ''' <summary>The objects that the next save writes: here, the new ones not yet written.</summary>
+        Public Function GetObjectsToSave() As ICollection
+            Return NewObjects.ToList()
+        End Function
+
         Private Function Map(t As Type) As Dictionary(Of Object, PersistentBase)
             Dim m As Dictionary(Of Object, PersistentBase) = Nothing
             If Not _identity.TryGetValue(t, m) Then

@@ -240,6 +240,22 @@ Namespace My
                 Me("EmailThrottling") = value
             End Set
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("<db-user>")>
+        Public ReadOnly Property RemindersDBUsername() As String
+            Get
+                Return CType(Me("RemindersDBUsername"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("<db-password>")>
+        Public ReadOnly Property RemindersDBPassword() As String
+            Get
+                Return CType(Me("RemindersDBPassword"), String)
+            End Get
+        End Property
     End Class
 
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),

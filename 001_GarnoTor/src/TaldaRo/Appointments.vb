@@ -562,7 +562,7 @@ Namespace GarnoTor.TaldaRo
             End Property
             Public ReadOnly Property ClientGUID() As DevExpress.Data.Filtering.OperandProperty
                 Get
-                    Return New DevExpress.Data.Filtering.OperandProperty(GetNestedName("ClientGUID"))
+                    Return New DevExpress.Data.Filtering.OperandProperty(GetNestedName("Client"))
                 End Get
             End Property
             Public ReadOnly Property AppointmentReferralGUID() As DevExpress.Data.Filtering.OperandProperty

@@ -78,7 +78,7 @@ Public Class Client
     ''' </summary>
     Public ReadOnly Property DOBYear() As Integer
         Get
-            If IsDBNull(DateOfBirth) Then
+            If DateOfBirth = Date.MinValue Then
                 Return 0
             Else
                 Return DateAndTime.Year(DateOfBirth)
@@ -91,7 +91,7 @@ Public Class Client
     ''' </summary>
     Public ReadOnly Property DOBMonth() As Integer
         Get
-            If IsDBNull(DateOfBirth) Then
+            If DateOfBirth = Date.MinValue Then
                 Return 0
             Else
                 Return DateAndTime.Month(DateOfBirth)
@@ -104,7 +104,7 @@ Public Class Client
     ''' </summary>
     Public ReadOnly Property DOBDay() As Integer
         Get
-            If IsDBNull(DateOfBirth) Then
+            If DateOfBirth = Date.MinValue Then
                 Return 0
             Else
                 Return DateAndTime.Day(DateOfBirth)
@@ -127,7 +127,7 @@ Public Class Client
     ''' </summary>
     Public ReadOnly Property ClientAge() As Long
         Get
-            If IsDBNull(DateOfBirth) Then
+            If DateOfBirth = Date.MinValue Then
                 Return 0
             Else
                 ' DateDiff with DateInterval.Year counts the calendar-year boundaries crossed, not
@@ -138,7 +138,7 @@ Public Class Client
                 ' AddYears moves the birth date to the same day and month in the current year. A
                 ' 29 February birth lands on 28 February in a non-leap year. Today() has no time
                 ' part, so the time of day does not affect this comparison.
-                If DateOfBirth.AddYears(CInt(yearsAgo)) >= Today() Then
+                If DateOfBirth.AddYears(CInt(yearsAgo)) <= Today() Then
                     Return yearsAgo
                 Else
                     Return yearsAgo - 1
@@ -169,10 +169,10 @@ Public Class Client
     ''' </summary>
     Public Shared Function GetClientList(ByVal clientEntryTypeID As Integer?, ByVal clientPractitionerID As Integer?, ByVal includeInactiveClients As Boolean?, ByVal clientAndThirdParty As Boolean?) As XPCollection(Of Client)
         Dim where = "[Deleted] = False"
-        If Not clientEntryTypeID = 0 Or clientEntryTypeID.HasValue Then
+        If Not clientEntryTypeID = 0 And clientEntryTypeID.HasValue Then
             where += String.Format(" and ClientEntryTypeID={0}", clientEntryTypeID)
         End If
-        If Not clientPractitionerID = 0 Or clientPractitionerID.HasValue Then
+        If Not clientPractitionerID = 0 And clientPractitionerID.HasValue Then
             where += String.Format(" and ClientPractitionerID={0}", clientPractitionerID)
         End If
         ' "Inactive" here means Deceased. If includeInactiveClients is Nothing, Not Nothing is

@@ -9,7 +9,8 @@ Namespace GarnoTor.TaldaRo
     Public Class vwClientNames
         Public Shared Function GetList() As XPView
             Dim viewResult As XPView
-            Using pSession As New Session
+            ' The session stays open with the view, which loads its rows through it when read.
+            Dim pSession As New Session
                 Dim view As New XPView(pSession, GetType(Client))
                 ' XPO sets GCRecord when an object is deleted with deferred deletion, so this
                 ' filter hides deleted clients.
@@ -22,7 +23,6 @@ Namespace GarnoTor.TaldaRo
                                                 , New ViewProperty("SurName", SortDirection.None, "SurName", False, True) _
                                                 })
                 viewResult = view
-            End Using
 
             Return viewResult
         End Function
