@@ -244,8 +244,8 @@ Imports System.ComponentModel
         ProcessExistingSlots()
 
         ' Only slots still available (status 1) are returned. Both bounds are dates only and are
-        ' inclusive. With DaysInFuture 7 the range runs from
-        ' midnight of day D to midnight of D+7, so later slots on D+7 are left out.
+        ' inclusive. With DaysInFuture 7 the range runs from midnight of day D to midnight of D+7,
+        ' so later slots on D+7 are left out.
         Dim SQL As String = String.Format("SELECT  dbo.OnlineBooking.OnlineBookingID AS ApptID, dbo.OnlineBooking.AppointmentTime, dbo.OnlineBooking.AppointmentEndTime, dbo.OnlineBooking.Description, dbo.Locations.Location, dbo.Users.UserID AS PractitionerID, dbo.Users.UserFirstname + ' ' + dbo.Users.UserLastName AS Practitioner, '' AS PractitionerCode FROM dbo.OnlineBooking INNER JOIN dbo.Locations ON dbo.OnlineBooking.LocationID = dbo.Locations.LocationID INNER JOIN dbo.Users ON dbo.OnlineBooking.PractitionerID = dbo.Users.UserID  WHERE dbo.OnlineBooking.OnlineBookingStatusID = 1 AND dbo.OnlineBooking.AppointmentTime >= '{0}'   AND dbo.OnlineBooking.AppointmentTime <= '{1}' ", Format(_appointmentDate, "yyyy-MM-dd"), Format(DateAdd(DateInterval.Day, _daysInFuture, _appointmentDate), "yyyy-MM-dd"))
         Console.WriteLine(SQL)
         Dim startDay As UnitOfWork = New UnitOfWork(XpoDefault.DataLayer)
