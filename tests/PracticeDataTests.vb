@@ -11,7 +11,10 @@ Public Class PracticeDataTests
     <Fact>
     Public Sub TheReminderSettingsRowIsCreatedSavedAndReadBack()
         Dim uow = Practice()
-        uow.ExecuteNonQuery("DELETE FROM AutoReminderSettings")
+        For Each row In New XPCollection(Of AutoReminderSettings)(uow).ToList()
+            uow.Delete(row)
+        Next
+        uow.CommitChanges()
         SMSProcessor.session = New Session(XpoDefault.DataLayer)
         Assert.Null(SMSProcessor.GetAutoReminderSettings())
 
