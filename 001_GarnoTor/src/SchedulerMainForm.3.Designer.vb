@@ -1,6 +1,0 @@
-Namespace GarnoTor
-Partial Class SchedulerMainForm
-    Inherits System.Windows.Forms.Form
-
-End Class
-End Namespace
