@@ -327,7 +327,7 @@ Module Main
                                         .AddedByUserID = -1
                                         .MessageDetail = BodyText(1)
                                         .SMSSessionID = SMSID
-                                        .SMSResult = 100
+                                        .SMSResult = SMSResultCode.SMSReply
                                         ' AppointmentTime starts as Date.MinValue, which is what
                                         ' Nothing means for a Date, so this is true only when a
                                         ' history or contact row supplied a time.
@@ -425,7 +425,7 @@ Module Main
                                     End If
 
                                     .SMSSessionID = SMSID
-                                    .SMSResult = 100
+                                    .SMSResult = SMSResultCode.SMSReply
                                     If Not AppointmentTime.Equals(Nothing) Then
                                         .ReminderAppointmentDate = AppointmentTime
                                     End If

@@ -528,9 +528,9 @@ Public Class SMSProcessor
         Dim ss As New DevExpress.Xpo.Session
         Select Case MessageType
             Case ReminderType.EMail
-                messages = New XPCollection(Of Templates)(ss, New BinaryOperator(Templates.Fields.ContactTypeID.PropertyName, 2))
+                messages = New XPCollection(Of Templates)(ss, New BinaryOperator(Templates.Fields.ContactTypeID.PropertyName, ContactType.Email))
             Case ReminderType.SMS
-                messages = New XPCollection(Of Templates)(ss, New BinaryOperator(Templates.Fields.ContactTypeID.PropertyName, 3))
+                messages = New XPCollection(Of Templates)(ss, New BinaryOperator(Templates.Fields.ContactTypeID.PropertyName, ContactType.SMS))
             Case ReminderType.All
         End Select
         If Not IsNothing(messages) Then

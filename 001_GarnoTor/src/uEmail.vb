@@ -267,7 +267,7 @@ Public Class uEmail
             Contact.MessageDetail = MessageBody
             Contact.ContactDate = DateTime.Today
             Contact.ContactTime = DateTime.Now
-            Contact.ContactTypeID = 2
+            Contact.ContactTypeID = ContactType.Email
             Contact.AddedByUserID = -1
             Contact.Client = uow.GetObjectByKey(Of TaldaRo.Client)(ClientGUID)
             uow.CommitChanges()

@@ -85,13 +85,13 @@ Public Class uSMS
             ' ContactDate holds the date only, while ContactTime keeps the full timestamp.
             ContactSMS.ContactDate = System.DateTime.Today
             ContactSMS.ContactTime = System.DateTime.Now
-            ContactSMS.ContactTypeID = 3
+            ContactSMS.ContactTypeID = ContactType.SMS
             ContactSMS.AddedByUserID = -1 'indicates autoSMS to user
             ContactSMS.Client = uow.GetObjectByKey(Of TaldaRo.Client)(ReminderToSend.ClientGUID)
 
             ContactSMS.SMSSessionID = SMS.Userinfo
             ContactSMS.SMSMsgID = MessageID
-            ContactSMS.SMSResult = 0
+            ContactSMS.SMSResult = SMSResultCode.Unknown
             ' DateTime.MinValue means the reminder has no appointment time, so the field is left
             ' unset rather than storing year 1.
             If Not System.DateTime.MinValue.Equals(ReminderToSend.AppointmentStartTime) Then
