@@ -967,8 +967,8 @@ Module Main
     Private Sub ProcessOnlineAppointments()
         ' The online connection values come only from switches; any that were not given are
         ' Nothing here.
-        Dim blah As New OnlineBookingMain(SQLINSTANCE, SQLDBNAME, ONLINESERVER, ONLINEDATABASE, ONLINEUSERNAME, ONLINEPASSWORD)
-        blah.SyncAppointments(90)
+        Dim onlineBooking As New OnlineBookingMain(SQLINSTANCE, SQLDBNAME, ONLINESERVER, ONLINEDATABASE, ONLINEUSERNAME, ONLINEPASSWORD)
+        onlineBooking.SyncAppointments(90)
 
 
     End Sub

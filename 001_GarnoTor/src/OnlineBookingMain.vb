@@ -147,8 +147,8 @@ Public Class OnlineBookingMain
             ' were not written from MP.
             If IsNothing(r.Values(13)) AndAlso r.Values(2) <> "approved" AndAlso r.Values(3) <> "MP Booking Supplies" Then
                 ' Need to add a block in MP and record the GUID in xx.MPGUID
-                Dim MPBooking1 As New DORVARO.MPOnlineBooking
-                With MPBooking1
+                Dim mpBooking As New DORVARO.MPOnlineBooking
+                With mpBooking
                     ' The date column plus the time-of-day column gives the full time. For
                     ' example, a date at midnight plus 09:30 gives 09:30 on that day.
                     .AppointmentStartTime = CDate(r.Values(10)).Add(r.Values(11))
@@ -163,17 +163,17 @@ Public Class OnlineBookingMain
                         .DescriptionString = customerDescription + ", " + r.Values(6).ToString
                     End If
                 End With
-                Dim ApptGUID As String = _oab.BookAppointment(MPBooking1)
+                Dim ApptGUID As String = _oab.BookAppointment(mpBooking)
                 ' A failed booking writes no GUID back.
                 If Not String.IsNullOrEmpty(ApptGUID) Then
                     _uowDal.ExecuteNonQuery("UPDATE `xx` SET MPGUID = @guid Where id=@id", New String() {"@guid", "@id"}, New Object() {ApptGUID, r.Values(8)})
                 End If
             ElseIf Not IsNothing(r.Values(13)) AndAlso r.Values(2) = "approved" Then
                 ' Cancel the MP appointment identified by its GUID.
-                Dim MPBooking1 As New DORVARO.MPOnlineBooking
+                Dim mpBooking As New DORVARO.MPOnlineBooking
                 ' Cancellation finds the MP appointment by the stored GUID. The other fields are
                 ' filled the same way as for a new block.
-                With MPBooking1
+                With mpBooking
                     .AppointmentGUID = r.Values(13)
                     .AppointmentStartTime = CDate(r.Values(10)).Add(r.Values(11))
                     .AppointmentEndTime = CDate(r.Values(10)).Add(r.Values(12))
@@ -186,7 +186,7 @@ Public Class OnlineBookingMain
                         .DescriptionString = customerDescription + ", " + r.Values(6).ToString
                     End If
                 End With
-                _oab.CancelAppointment(MPBooking1)
+                _oab.CancelAppointment(mpBooking)
             End If
         Next
 
@@ -255,7 +255,7 @@ Public Class OnlineBookingMain
 
                         Dim bookingid As Integer = CInt(_uowDal.ExecuteScalar("select booking_id from booking_slots where id = @id", New String() {"@id"}, New Object() {defid}))
 
-                        Dim apptchunk As timeslots.bookings = uow.GetObjectByKey(Of timeslots.bookings)(bookingid)
+                        Dim booking As timeslots.bookings = uow.GetObjectByKey(Of timeslots.bookings)(bookingid)
 
                         Dim status As String
                         If CBool(dr.Item(7)) Then
@@ -264,8 +264,8 @@ Public Class OnlineBookingMain
                             status = "deleted"
                         End If
 
-                        apptchunk.calendar_id = CUInt(dr.Item(0))
-                        apptchunk.booking_status = status
+                        booking.calendar_id = CUInt(dr.Item(0))
+                        booking.booking_status = status
                         uow.CommitChanges()
 
                 End Select

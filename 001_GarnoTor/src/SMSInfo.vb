@@ -324,27 +324,27 @@ Public Class SMSInfoSMSCentral
 
         Dim xml_doc As New XmlDocument
         xml_doc.LoadXml(rslt)
-        Dim NODES_ As XmlNodeList = xml_doc.GetElementsByTagName("outcome")
-        Dim _dl As String = ""
-        For Each node As XmlNode In NODES_
+        Dim outcomes As XmlNodeList = xml_doc.GetElementsByTagName("outcome")
+        Dim status As String = ""
+        For Each node As XmlNode In outcomes
 
             Select Case node.InnerText.ToUpper()
                 Case "OK"
-                    _dl = "SENT"
+                    status = "SENT"
                 Case "QUEUED"
-                    _dl = "RESEND"
+                    status = "RESEND"
                 Case "MAXSEND"
-                    _dl = "RESEND"
+                    status = "RESEND"
                 Case "FROMERR"
-                    _dl = "RESEND"
+                    status = "RESEND"
                 Case "TOERR"
-                    _dl = "RESEND"
+                    status = "RESEND"
                 Case Else
-                    _dl = "RESEND"
+                    status = "RESEND"
             End Select
         Next
 
-        Return _dl
+        Return status
 
     End Function
 

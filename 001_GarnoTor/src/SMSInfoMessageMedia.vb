@@ -166,10 +166,10 @@ Namespace GarnoTor
         ''' <param name="fromNumber">the sender shown to the recipient</param>
         Public Function SendMsg(message As String, mobileNumber As String, fromNumber As String, Optional replyOption As Integer = -1) As String Implements ISMSInfo.SendMsg
 
-            Dim abc As Guid = Guid.NewGuid()
+            Dim messageGuid As Guid = Guid.NewGuid()
 
-            _UserInfo = abc.ToString()
-            _MessageMediaId = Math.Abs(abc.GetHashCode())
+            _UserInfo = messageGuid.ToString()
+            _MessageMediaId = Math.Abs(messageGuid.GetHashCode())
 
             Dim proxy As MessageMediaSoapClient = New MessageMediaSoapClient(_Username, _Password)
 

@@ -72,8 +72,8 @@ Public Class SMSProcessor
 
     Public Shared Function GetAutoReminderSettings() As TaldaRo.AutoReminderSettings
         ' Settings are a single row with ARSID 1. This returns Nothing when that row is absent.
-        Dim strate = CriteriaOperator.Parse(TaldaRo.AutoReminderSettings.Fields.ARSID.PropertyName & "=" & "1")
-        aRS = session.FindObject(Of TaldaRo.AutoReminderSettings)(strate)
+        Dim criteria = CriteriaOperator.Parse(TaldaRo.AutoReminderSettings.Fields.ARSID.PropertyName & "=" & "1")
+        aRS = session.FindObject(Of TaldaRo.AutoReminderSettings)(criteria)
         If Not aRS Is Nothing Then
             ' A provider from Main.SMSPROVIDER wins unless it is the built-in default. In that case the stored
             ' provider is used, or ESMS when none is stored. These changes are not saved here.

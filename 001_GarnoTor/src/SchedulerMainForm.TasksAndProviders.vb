@@ -199,9 +199,9 @@ Partial Public Class SchedulerMainForm
         ' entered.
         SaveSettings()
         My.Settings.Reload()
-        Dim xObj As New OnlineBookingMain
+        Dim onlineBooking As New OnlineBookingMain
         Cursor = Cursors.WaitCursor
-        xObj.UpdatePractitionerAvailability(90)
+        onlineBooking.UpdatePractitionerAvailability(90)
         Cursor = Cursors.Default
         MessageBox.Show("Update Completed.")
     End Sub
@@ -209,9 +209,9 @@ Partial Public Class SchedulerMainForm
     Private Sub btnSyncAppointments_Click(sender As Object, e As EventArgs) Handles btnSyncAppointments.Click
         SaveSettings()
         My.Settings.Reload()
-        Dim xObj As New OnlineBookingMain
+        Dim onlineBooking As New OnlineBookingMain
         Cursor = Cursors.WaitCursor
-        xObj.SyncAppointments(90)
+        onlineBooking.SyncAppointments(90)
         Cursor = Cursors.Default
         MessageBox.Show("Update Completed.")
     End Sub

@@ -610,18 +610,18 @@ Public Class Client
     <NonPersistent()> _
     Public Property GenderExpanded() As String
         Get
-            Dim _tempStr As String
+            Dim expanded As String
             ' Any Gender value other than "M" or "F", including Nothing, displays as "Not
             ' specified".
             If Gender = "M" Then
-                _tempStr = "Male"
+                expanded = "Male"
             ElseIf Gender = "F" Then
-                _tempStr = "Female"
+                expanded = "Female"
             Else
-                _tempStr = "Not specified"
+                expanded = "Not specified"
             End If
 
-            Return _tempStr
+            Return expanded
         End Get
         Set(ByVal value As String)
             ' Any text other than "Male" or "Female", including "Not specified", sets Gender to

@@ -65,8 +65,8 @@ Public Class bookings_slots
         MyBase.New(session)
         ' This constructor is used when an object is loaded from a persistent storage.
         ' Do not place any code here or place it only when necessary.
-        Dim _cnt As Integer = CInt(session.ExecuteScalar("Select Coalesce(Max(id), 0) From ts_booking_bookings_slots"))
-        Me.id = CUInt(_cnt + 1)
+        Dim maxID As Integer = CInt(session.ExecuteScalar("Select Coalesce(Max(id), 0) From ts_booking_bookings_slots"))
+        Me.id = CUInt(maxID + 1)
     End Sub
     Public Overrides Sub AfterConstruction()
         MyBase.AfterConstruction()
