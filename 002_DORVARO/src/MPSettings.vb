@@ -18,16 +18,12 @@ Partial Public Class MPSettings
     ''' InitializeComponent, so components stays Nothing, which Dispose allows for.
     ''' </summary>
     Public Sub New(ByVal info As SerializationInfo, ByVal ctxt As StreamingContext)
-        Dim si As SerializationInfo = info
-
         ' GetValue returns Object, so assigning it to the String property relies on implicit
         ' conversion.
-        LocalDBName = si.GetValue(STR_LocalDBName, GetType(String))
-        LocalDBPassword = si.GetString(STR_LocalDBPassword)
-        LocalDBUsername = si.GetString(STR_LocalDBUsername)
-        LocalSQLServer = si.GetValue(STR_LocalSQLServer, GetType(String))
-
-        si = Nothing
+        LocalDBName = info.GetValue(STR_LocalDBName, GetType(String))
+        LocalDBPassword = info.GetString(STR_LocalDBPassword)
+        LocalDBUsername = info.GetString(STR_LocalDBUsername)
+        LocalSQLServer = info.GetValue(STR_LocalSQLServer, GetType(String))
     End Sub
 
     <Description("SQL Database Name for the database on this computer:  Default - myPractice")> Property LocalDBName As String
@@ -40,14 +36,10 @@ Partial Public Class MPSettings
     ''' These key names must match the deserialization constructor, or reading back throws.
     ''' </summary>
     Public Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext) Implements System.Runtime.Serialization.ISerializable.GetObjectData
-        Dim si As SerializationInfo = info
-
-        si.AddValue(STR_LocalDBName, LocalDBName)
-        si.AddValue(STR_LocalDBPassword, LocalDBPassword)
-        si.AddValue(STR_LocalDBUsername, LocalDBUsername)
-        si.AddValue(STR_LocalSQLServer, LocalSQLServer)
-
-        si = Nothing
+        info.AddValue(STR_LocalDBName, LocalDBName)
+        info.AddValue(STR_LocalDBPassword, LocalDBPassword)
+        info.AddValue(STR_LocalDBUsername, LocalDBUsername)
+        info.AddValue(STR_LocalSQLServer, LocalSQLServer)
     End Sub
 
     ''' <summary>
