@@ -216,14 +216,14 @@ Imports System.ComponentModel
 
         For Each aRow As DataRow In avlblApptsDatatable.Rows
             Dim ob As OnlineBooking = New OnlineBooking(OnlAppts)
-            ob.AppointmentGUID = (New Guid)
-            ob.AppointmentEndTime = (CType(aRow("End"), Date))
-            ob.AppointmentTime = (CType(aRow("Start"), Date))
+            ob.AppointmentGUID = New Guid
+            ob.AppointmentEndTime = CType(aRow("End"), Date)
+            ob.AppointmentTime = CType(aRow("Start"), Date)
             ' The description stays empty until a booking stores the client's text. Cancellation
             ' later compares against that text.
             ob.Description = ""
-            ob.PractitionerID = (CType(aRow("PractitionerID"), Integer))
-            ob.LocationID = (CType(aRow("LocationID"), Integer))
+            ob.PractitionerID = CType(aRow("PractitionerID"), Integer)
+            ob.LocationID = CType(aRow("LocationID"), Integer)
             ' Status 1 is the only status that the sync loads and that booking accepts.
             ob.OnlineBookingStatusID = 1
 
