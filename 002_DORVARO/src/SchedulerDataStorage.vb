@@ -167,14 +167,14 @@ Imports System.ComponentModel
 
         For o As Integer = onlineApptsCollection.Count - 1 To 0 Step -1
             'iterate backwards, see http://www.devexpress.com/Support/Center/p/B2884.aspx
-            Dim o1 As OnlineBooking = CType(onlineApptsCollection.Object(o), OnlineBooking)
+            Dim slot As OnlineBooking = CType(onlineApptsCollection.Object(o), OnlineBooking)
             ' The match uses the Hash value alone, so two free-time rows with equal hashes count
             ' as one slot.
             Dim existsInavlblAppts As Boolean = False
             For Each ApptRow As DataRow In avlblApptsDatatable.Rows
                 ' The free-time table must have an integer "Hash" column, or this cast fails.
                 Dim RowHash As Integer = ApptRow.Item("Hash")
-                If RowHash.Equals(o1.Hash) Then
+                If RowHash.Equals(slot.Hash) Then
                     existsInavlblAppts = True
                     Exit For
                 End If
@@ -215,22 +215,22 @@ Imports System.ComponentModel
         Dim BkdOnlApptsCollection As XPCollection(Of OnlineBooking) = New XPCollection(Of OnlineBooking)(OnlAppts)
 
         For Each aRow As DataRow In avlblApptsDatatable.Rows
-            Dim ob As OnlineBooking = New OnlineBooking(OnlAppts)
-            ob.AppointmentGUID = New Guid
-            ob.AppointmentEndTime = CType(aRow("End"), Date)
-            ob.AppointmentTime = CType(aRow("Start"), Date)
+            Dim newSlot As OnlineBooking = New OnlineBooking(OnlAppts)
+            newSlot.AppointmentGUID = New Guid
+            newSlot.AppointmentEndTime = CType(aRow("End"), Date)
+            newSlot.AppointmentTime = CType(aRow("Start"), Date)
             ' The description stays empty until a booking stores the client's text. Cancellation
             ' later compares against that text.
-            ob.Description = ""
-            ob.PractitionerID = CType(aRow("PractitionerID"), Integer)
-            ob.LocationID = CType(aRow("LocationID"), Integer)
+            newSlot.Description = ""
+            newSlot.PractitionerID = CType(aRow("PractitionerID"), Integer)
+            newSlot.LocationID = CType(aRow("LocationID"), Integer)
             ' Status 1 is the only status that the sync loads and that booking accepts.
-            ob.OnlineBookingStatusID = 1
+            newSlot.OnlineBookingStatusID = 1
 
             ' The hash is copied so that the next sync can pair this slot with its free-time row.
-            ob.Hash = CType(aRow("Hash"), Integer)
+            newSlot.Hash = CType(aRow("Hash"), Integer)
 
-            BkdOnlApptsCollection.Add(ob)
+            BkdOnlApptsCollection.Add(newSlot)
         Next
         OnlAppts.CommitChanges()    'Finally, actually save the additions
 
@@ -248,9 +248,9 @@ Imports System.ComponentModel
         ' so later slots on D+7 are left out.
         Dim SQL As String = String.Format("SELECT  dbo.OnlineBooking.OnlineBookingID AS ApptID, dbo.OnlineBooking.AppointmentTime, dbo.OnlineBooking.AppointmentEndTime, dbo.OnlineBooking.Description, dbo.Locations.Location, dbo.Users.UserID AS PractitionerID, dbo.Users.UserFirstname + ' ' + dbo.Users.UserLastName AS Practitioner, '' AS PractitionerCode FROM dbo.OnlineBooking INNER JOIN dbo.Locations ON dbo.OnlineBooking.LocationID = dbo.Locations.LocationID INNER JOIN dbo.Users ON dbo.OnlineBooking.PractitionerID = dbo.Users.UserID  WHERE dbo.OnlineBooking.OnlineBookingStatusID = 1 AND dbo.OnlineBooking.AppointmentTime >= '{0}'   AND dbo.OnlineBooking.AppointmentTime <= '{1}' ", Format(_appointmentDate, "yyyy-MM-dd"), Format(DateAdd(DateInterval.Day, _daysInFuture, _appointmentDate), "yyyy-MM-dd"))
         Console.WriteLine(SQL)
-        Dim startDay As UnitOfWork = New UnitOfWork(XpoDefault.DataLayer)
+        Dim uow As UnitOfWork = New UnitOfWork(XpoDefault.DataLayer)
 
-        Dim result As SelectedData = startDay.ExecuteQuery(SQL)
+        Dim result As SelectedData = uow.ExecuteQuery(SQL)
 
 		' When no rows come back, the upper bound is -1 and this gives an empty array, not
 		' Nothing.
@@ -279,9 +279,9 @@ Imports System.ComponentModel
         ' This must run before FreeTime is built, because it rebinds the storages that FreeTime
         ' reads.
         FillStorage()
-		Dim FT As FreeTime = New FreeTime(PractitionerAvailabilityStorage, AppointmentsStorage)
-		FT.GetAllAvailableAppointments(_appointmentDate, _daysInFuture)
-		Return FT.freeApptDatatable
+		Dim freeTime As FreeTime = New FreeTime(PractitionerAvailabilityStorage, AppointmentsStorage)
+		freeTime.GetAllAvailableAppointments(_appointmentDate, _daysInFuture)
+		Return freeTime.freeApptDatatable
 	End Function
 
 	Friend Function GetPractitionerAvailablility() As DataTable
@@ -289,9 +289,9 @@ Imports System.ComponentModel
 
 		FillStorage()
 
-		Dim FT As FreeTime = New FreeTime(PractitionerAvailabilityStorage, AppointmentsStorage)
-		FT.GetPractitionerAvailability(_appointmentDate, _daysInFuture)
-		Return FT.availableTimeDatatable
+		Dim freeTime As FreeTime = New FreeTime(PractitionerAvailabilityStorage, AppointmentsStorage)
+		freeTime.GetPractitionerAvailability(_appointmentDate, _daysInFuture)
+		Return freeTime.availableTimeDatatable
 	End Function
 
     Private Sub FillStorage()
@@ -311,9 +311,9 @@ Imports System.ComponentModel
         'They then need to see the existing appointments they requests whilst walking through the online Booking process.
         Dim SQL As String = String.Format("SELECT  dbo.OnlineBooking.OnlineBookingID AS ApptID, dbo.OnlineBooking.AppointmentTime, dbo.OnlineBooking.AppointmentEndTime, dbo.OnlineBooking.Description, dbo.Locations.Location, dbo.Users.UserID AS PractitionerID, dbo.Users.UserFirstname + ' ' + dbo.Users.UserLastName AS Practitioner, '' AS PractitionerCode FROM dbo.OnlineBooking INNER JOIN dbo.Locations ON dbo.OnlineBooking.LocationID = dbo.Locations.LocationID INNER JOIN dbo.Users ON dbo.OnlineBooking.PractitionerID = dbo.Users.UserID  WHERE dbo.OnlineBooking.AppointmentTime >= '{0}'   AND dbo.OnlineBooking.AppointmentTime <= '{1}' AND (dbo.OnlineBooking.Description = N'{2}') AND (dbo.OnlineBooking.OnlineBookingStatusID = 2 OR dbo.OnlineBooking.OnlineBookingStatusID = 3) ", Format(_appointmentDate, "yyyy-MM-dd"), Format(DateAdd(DateInterval.Day, _daysInFuture, _appointmentDate), "yyyy-MM-dd"), Replace(_description, "'", "''"))
         Console.WriteLine(SQL)
-        Dim startDay As UnitOfWork = New UnitOfWork(XpoDefault.DataLayer)
+        Dim uow As UnitOfWork = New UnitOfWork(XpoDefault.DataLayer)
 
-        Dim result As SelectedData = startDay.ExecuteQuery(SQL)
+        Dim result As SelectedData = uow.ExecuteQuery(SQL)
 
         Dim bookedOnlineSlots(result.ResultSet(0).Rows.Count - 1) As OnlineBookingSlot
 
@@ -337,7 +337,7 @@ Imports System.ComponentModel
     ''' Returns True when no current free-time row has the slot's hash. The check uses the window in
     ''' _appointmentDate and _daysInFuture, so the caller sets these first.
     ''' </summary>
-    Friend Function IsAppointmentTaken(obs As OnlineBooking) As Boolean
+    Friend Function IsAppointmentTaken(slot As OnlineBooking) As Boolean
         'When a new appointment is being requested, this function checks if the slot still exists in the available appointments list. 
         'If the HASH value obtained from the slot requested in online booking table, to any in the FT dataset.
 
@@ -345,7 +345,7 @@ Imports System.ComponentModel
 
         For Each ApptRow As DataRow In avlblApptsDatatable.Rows
             Dim RowHash As Integer = ApptRow.Item("Hash")
-            If RowHash.Equals(obs.Hash) Then
+            If RowHash.Equals(slot.Hash) Then
                 Return False
             End If
         Next
@@ -513,19 +513,19 @@ Imports System.ComponentModel
 
         ' A missing practice appointment aborts the cancel, so the slot's status stays unchanged
         ' as well.
-        Dim PMA As Appointments = BackendUofW.GetObjectByKey(Of Appointments)(onlineBookingOBJ.AppointmentGUID)
+        Dim myPracticeAppt As Appointments = BackendUofW.GetObjectByKey(Of Appointments)(onlineBookingOBJ.AppointmentGUID)
 
-        If IsNothing(PMA) Then
+        If IsNothing(myPracticeAppt) Then
             Return "Appointment not found in myPractice Database"
         End If
 
         ' The practice appointment gets status 7 and the slot gets status 5. Both are saved
         ' together.
-        PMA.StatusID = 7
+        myPracticeAppt.StatusID = 7
         ' The new note is a "***Online Cancellation - <now>***" line, then CRLF, then the previous
         ' notes, so older text is kept below it.
-        PMA.AppointmentNotes = String.Format("***Online Cancellation - {2}***{1}{0}", PMA.AppointmentNotes, vbCrLf, DateTime.Now)
-        PMA.AppointmentLastUpdated = Now()
+        myPracticeAppt.AppointmentNotes = String.Format("***Online Cancellation - {2}***{1}{0}", myPracticeAppt.AppointmentNotes, vbCrLf, DateTime.Now)
+        myPracticeAppt.AppointmentLastUpdated = Now()
 
         onlineBookingOBJ.OnlineBookingStatusID = 5 'Clent Cancelled
         BackendUofW.CommitChanges()
@@ -566,15 +566,15 @@ Imports System.ComponentModel
             Return "Online Booking Slot not Found"
         End If
 
-        Dim PMA As Appointments = BackendUofW.GetObjectByKey(Of Appointments)(onlineBookingOBJ.AppointmentGUID)
+        Dim myPracticeAppt As Appointments = BackendUofW.GetObjectByKey(Of Appointments)(onlineBookingOBJ.AppointmentGUID)
 
-        If IsNothing(PMA) Then
+        If IsNothing(myPracticeAppt) Then
             Return "Appointment not found in myPractice Database"
         End If
 
-        PMA.StatusID = 7
-        PMA.AppointmentNotes = String.Format("***Online Cancellation - {2}***{1}{0}", PMA.AppointmentNotes, vbCrLf, DateTime.Now)
-        PMA.AppointmentLastUpdated = Now()
+        myPracticeAppt.StatusID = 7
+        myPracticeAppt.AppointmentNotes = String.Format("***Online Cancellation - {2}***{1}{0}", myPracticeAppt.AppointmentNotes, vbCrLf, DateTime.Now)
+        myPracticeAppt.AppointmentLastUpdated = Now()
 
         onlineBookingOBJ.OnlineBookingStatusID = 5 'Clent Cancelled
         BackendUofW.CommitChanges()
@@ -594,9 +594,9 @@ Imports System.ComponentModel
         'Before we query the information from the chedule storage, we need to synchronise the 'pool' of availability slots contained in the Online 
         ProcessExistingSlots()
 
-        Dim FT As FreeTime = New FreeTime(PractitionerAvailabilityStorage, AppointmentsStorage)
-        FT.GetBookedAppointments(_appointmentDate, _daysInFuture)
-        Return FT.allBookedApptDatatable
+        Dim freeTime As FreeTime = New FreeTime(PractitionerAvailabilityStorage, AppointmentsStorage)
+        freeTime.GetBookedAppointments(_appointmentDate, _daysInFuture)
+        Return freeTime.allBookedApptDatatable
     End Function
 
 End Class
