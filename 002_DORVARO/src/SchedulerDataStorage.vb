@@ -161,7 +161,7 @@ Imports System.ComponentModel
         ' The time bounds exclude both ends, and only status 1 (available) slots are loaded. Slots
         ' in any other status are never deleted or matched by this sync. Unlike the SQL queries,
         ' this filter keeps the time of day in _appointmentDate.
-        Dim OnlineApptsCollection As XPCollection(Of OnlineBooking) = New XPCollection(Of OnlineBooking)(OnlApptsInDatabase, DevExpress.Data.Filtering.CriteriaOperator.Parse("AppointmentTime > ? AND AppointmentTime < ? And OnlineBookingStatusID = 1", _appointmentDate, DateAdd(DateInterval.Day, _daysInFuture, _appointmentDate)))
+        Dim onlineApptsCollection As XPCollection(Of OnlineBooking) = New XPCollection(Of OnlineBooking)(OnlApptsInDatabase, DevExpress.Data.Filtering.CriteriaOperator.Parse("AppointmentTime > ? AND AppointmentTime < ? And OnlineBookingStatusID = 1", _appointmentDate, DateAdd(DateInterval.Day, _daysInFuture, _appointmentDate)))
 
         'Now loop thought the onlineApptsCollection, and check for a matching 'HASH' in the AvailableApptsDataTable
 
