@@ -277,7 +277,6 @@ End Class
 Public Class StoredBookingSlots
 
     Public Shared Function GetList(ClientGUID As Guid) As Dictionary(Of Integer, Guid)
-        Dim ds As New Dictionary(Of Integer, Guid)
-        Return ds
+        Return New Dictionary(Of Integer, Guid)
     End Function
 End Class
