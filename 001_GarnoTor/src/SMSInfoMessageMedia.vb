@@ -292,13 +292,13 @@ Namespace GarnoTor
 
                         If replyLookup.ContainsKey(reply.uid) Then
 
-                            Dim test As String = replyLookup(reply.uid)
+                            Dim smsReference As String = replyLookup(reply.uid)
 
-                            retVal += String.Format("SMS reference: {0} Reply: {1} Received date/time: {2}" & vbCrLf, test, reply.content, reply.received)
+                            retVal += String.Format("SMS reference: {0} Reply: {1} Received date/time: {2}" & vbCrLf, smsReference, reply.content, reply.received)
 
-                            If Not _receiptLookup.ContainsKey(test) Then
+                            If Not _receiptLookup.ContainsKey(smsReference) Then
 
-                                _receiptLookup.Add(test, reply.receiptId)
+                                _receiptLookup.Add(smsReference, reply.receiptId)
 
                             End If
 

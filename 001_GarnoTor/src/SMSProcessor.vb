@@ -156,23 +156,23 @@ Public Class SMSProcessor
                 Try
                     Dim Result As Boolean = SendAppointmentSMS(RemindersToSend(i), TestRun, ReplyOption)
                     If Not TestRun Then
-                        Dim x As New AutoReminderHistory(_uow)
-                        x.ClientGUID = RemindersToSend(i).ClientGUID
-                        x.AppointmentGUID = RemindersToSend(i).AppointmentGUID
-                        x.AppointmentStartTime = RemindersToSend(i).AppointmentStartTime
+                        Dim history As New AutoReminderHistory(_uow)
+                        history.ClientGUID = RemindersToSend(i).ClientGUID
+                        history.AppointmentGUID = RemindersToSend(i).AppointmentGUID
+                        history.AppointmentStartTime = RemindersToSend(i).AppointmentStartTime
                         ' _smsReminder was created for this reminder inside SendAppointmentSMS. If
                         ' UserInfo is not in GUID format, New Guid throws, and the inner Catch
                         ' skips this reminder's history row.
                         If IsNothing(_smsReminder.UserInfo) OrElse String.Empty.Equals(_smsReminder.UserInfo) Then
-                            x.InternalSessionID = Guid.Empty
+                            history.InternalSessionID = Guid.Empty
                         Else
-                            x.InternalSessionID = New Guid(_smsReminder.UserInfo)
+                            history.InternalSessionID = New Guid(_smsReminder.UserInfo)
                         End If
-                        x.NotificationType = "SMS"
-                        x.SendDateTime = Date.Now
-                        x.SentTo = _sentTo
-                        x.SMSResultCode = CInt(_reason)
-                        x = Nothing
+                        history.NotificationType = "SMS"
+                        history.SendDateTime = Date.Now
+                        history.SentTo = _sentTo
+                        history.SMSResultCode = CInt(_reason)
+                        history = Nothing
                         _uow.CommitChanges()
                         Main.logCommand(String.Format("Sending reminder SMS to {0}", _sentTo), Result, "Reason:" & _reason.ToString)
                     End If
@@ -222,13 +222,13 @@ Public Class SMSProcessor
 
                     ' Unlike the SMS path, the email history row is written even in a test run. It
                     ' is committed per reminder, so rows already saved survive a later failure.
-                    Dim x As New AutoReminderHistory(_uow)
-                    x.ClientGUID = RemindersToSend(i).ClientGUID
-                    x.AppointmentGUID = RemindersToSend(i).AppointmentGUID
-                    x.AppointmentStartTime = RemindersToSend(i).AppointmentStartTime
-                    x.NotificationType = "Email"
-                    x.SendDateTime = Date.Now
-                    x.SentTo = _sentTo
+                    Dim history As New AutoReminderHistory(_uow)
+                    history.ClientGUID = RemindersToSend(i).ClientGUID
+                    history.AppointmentGUID = RemindersToSend(i).AppointmentGUID
+                    history.AppointmentStartTime = RemindersToSend(i).AppointmentStartTime
+                    history.NotificationType = "Email"
+                    history.SendDateTime = Date.Now
+                    history.SentTo = _sentTo
                     _uow.CommitChanges()
                     Main.logCommand(String.Format("Sending reminder email to {0}", _sentTo), result, _reason.ToString)
                     msgToSend = msgToSend & String.Format("<tr><td>{0}</td><td>{1}</td><td>{2}</td><td>{3}</td><td>{4}</td></tr>",

@@ -5,7 +5,7 @@ Namespace GarnoTor
 Partial Public Class SchedulerMainForm
     Inherits System.Windows.Forms.Form
 
-    Private Sub MPAlertsSettings_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub SchedulerMainForm_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         _mps = New MPSettings()
         _mps.LoadSettings()
         With My.Settings
