@@ -13,7 +13,6 @@ Public Class MessageTransformer
             Using TemplateVariablesCollection As New XPCollection(Of TemplateVariables)(sesh)
                 For Each TemplateVariable As TemplateVariables In TemplateVariablesCollection
                     Dim SearchFor As String = TemplateVariable.TemplateVariable
-                    Dim DBField As String = TemplateVariable.DatabaseField
                     Dim ReplaceWith As String = String.Empty
                     Select Case SearchFor
                         Case "<CLIENTNAME>"
